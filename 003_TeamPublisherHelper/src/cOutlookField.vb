@@ -7,6 +7,13 @@ Public Class cOutlookField
     Public FieldType As Long
     Public UserDefined As Boolean
     Public SharePointField As String
+
+    ' Field types beyond Outlook's OlUserPropertyType values, as mOutlookSupportedFields.GetDataType reads them.
+    Public Enum TypeConstants
+        DateInternal = 5
+        Choice = 2000000
+        MultiLineText = 1000000
+    End Enum
 End Class
 Public Class cOutlookFields
     Public dicList As Dictionary(Of String, cOutlookField)

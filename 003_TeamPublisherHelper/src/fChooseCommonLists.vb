@@ -33,7 +33,7 @@ Public Class fChooseCommonLists
             cbTypes.SelectedIndex = 4
         End If
 
-        ' This runs only at load. Changing the type later does not re-enable optExisting.
+        ' This runs only at load; a later type change enables optExisting when that type has lists.
         If lvLists.Items.Count > 0 Then
             optExisting.Checked = True
             cmdDelete.Enabled = True
@@ -63,6 +63,7 @@ L0:
             Case 4
                 objTeamSettings.objConfiguredListsContact.ToListView(lvLists)
         End Select
+        optExisting.Enabled = (lvLists.Items.Count > 0)
         optExisting.Text = "Existing SharePoint Lists that are already mapped and configured for '" & cbTypes.Text & "' type"
         Exit Sub
 L0:

@@ -17,13 +17,12 @@ Public Class fChooseMapping
 1:      On Error GoTo ErrHandler
 
 2:      If FolderPath <> "" Then
-3:          Dim strConfiguredLists As String = ReadSettingFromRegistry(EncodeFolderPath(FolderPath), "ConfiguredLists", "")
-
+            ' Folder lists are kept in the team settings (strTPS6); only the picked folder's are offered.
 4:          objConfiguredLists = New cConfiguredLists
 
-5:          If strConfiguredLists <> "" Then
-6:              objConfiguredLists.FromString(strConfiguredLists)
-7:          End If
+5:          For Each objPair As KeyValuePair(Of String, cConfiguredList) In objTeamSettings.objConfiguredLists.DicList
+6:              If objPair.Value.strFolderPath = FolderPath Then objConfiguredLists.DicList.Add(objPair.Key, objPair.Value)
+7:          Next
 8:          objConfiguredLists.ToListView(Me.lvLists)
 9:          lblCurrentFolder.Text = FolderName
 10:     Else

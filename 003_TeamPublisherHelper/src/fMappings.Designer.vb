@@ -190,7 +190,7 @@ Partial Class fMappings
         Me.tsCopyMappingFrom.Size = New System.Drawing.Size(64, 22)
         Me.tsCopyMappingFrom.TabIndex = 33
         Me.tsCopyMappingFrom.Text = "ToolStrip1"
-        Me.tsCopyMappingFrom.Visible = False
+        Me.tsCopyMappingFrom.Visible = True
         '
         'menuMapping
         '

@@ -1066,7 +1066,7 @@ L0:
                 Me.Height = 285
             End If
 
-            fProgressDialog.Hide()
+            Call EndProgressDialog()
 
         End If
 
@@ -1288,10 +1288,9 @@ L0:
                                     With objOutlookField
                                         .FieldName = objItemProperty.Name
 
-                                        ' Text-type properties are kept only when they hold
-                                        ' Outlook-internal dates. All other text properties are
-                                        ' dropped.
-                                        If objItemProperty.Type = outlook.OlUserPropertyType.olText Then
+                                        ' Outlook-internal properties are kept only when they
+                                        ' hold dates. All other internal properties are dropped.
+                                        If objItemProperty.Type = outlook.OlUserPropertyType.olOutlookInternal Then
                                             If IsDateFieldOutlookInternal(objItemProperty.Name) Then
                                                 'its actually a field with date values
                                                 .FieldType = cOutlookField.TypeConstants.DateInternal

@@ -424,7 +424,7 @@ L0:
         Dim strDate As String
 
         ' Month and day are not zero-padded, so single-digit parts give one character each.
-        strDate = Year(dtDate) & "-" & Month(dtDate) & "-" & Day(dtDate)
+        strDate = Year(dtDate) & "-" & Month(dtDate) & "-" & DateAndTime.Day(dtDate)
         ToTeamTimeSheetDateFormat = strDate
         Exit Function
 L0:

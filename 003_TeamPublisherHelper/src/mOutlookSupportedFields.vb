@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Module mOutlookSupportedFields
+Public Module mOutlookSupportedFields
 	
 	
 	''' <summary>

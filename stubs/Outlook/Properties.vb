@@ -1,0 +1,173 @@
+' Stand-in for Microsoft Outlook's interop assembly: an item's ItemProperties, UserProperties and
+' Attachments, working on the item's values until the item is saved.
+Imports System.IO
+
+''' <summary>
+''' The built-in properties of the item's type, then its user properties; 0-based or by name.
+''' </summary>
+Public Class ItemProperties
+    Implements IEnumerable
+    Private lstProperties As New List(Of ItemProperty)
+
+    Friend Sub New(ByVal objItem As OutlookItem)
+        For Each strField As String In objItem.Fields()
+            lstProperties.Add(New ItemProperty(objItem, Split(strField, ":")(0), CInt(Split(strField, ":")(1)), False))
+        Next
+        For Each objProperty As UserProperty In objItem.lstUserProperties
+            lstProperties.Add(New ItemProperty(objItem, objProperty.Name, objProperty.Type, True))
+        Next
+    End Sub
+
+    Public ReadOnly Property Count() As Integer
+        Get
+            Return lstProperties.Count
+        End Get
+    End Property
+
+    Default Public ReadOnly Property Item(ByVal Index As Object) As ItemProperty
+        Get
+            If TypeOf Index Is String Then
+                Return lstProperties.Find(Function(p) String.Compare(p.Name, Index, True) = 0)
+            End If
+            Return lstProperties(Index)
+        End Get
+    End Property
+
+    Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+        Return lstProperties.GetEnumerator()
+    End Function
+End Class
+
+Public Class ItemProperty
+    Private objItem As OutlookItem
+    Public ReadOnly Property Name() As String
+    Public ReadOnly Property Type() As OlUserPropertyType
+    Public ReadOnly Property IsUserProperty() As Boolean
+
+    Friend Sub New(ByVal objParent As OutlookItem, ByVal strName As String, ByVal olType As OlUserPropertyType, ByVal blnUser As Boolean)
+        objItem = objParent
+        Name = strName
+        Type = olType
+        IsUserProperty = blnUser
+    End Sub
+
+    Public Property Value() As Object
+        Get
+            If IsUserProperty Then Return objItem.UserProperties.Find(Name).Value
+            Return objItem.GetValue(Name)
+        End Get
+        Set(ByVal objValue As Object)
+            If IsUserProperty Then
+                objItem.UserProperties.Find(Name).Value = objValue
+            Else
+                objItem.SetValue(Name, objValue)
+            End If
+        End Set
+    End Property
+End Class
+
+Public Class UserProperties
+    Private objItem As OutlookItem
+
+    Friend Sub New(ByVal objParent As OutlookItem)
+        objItem = objParent
+    End Sub
+
+    ''' <summary>
+    ''' The user property of that name in any case, or Nothing.
+    ''' </summary>
+    Public Function Find(ByVal Name As String) As UserProperty
+        Return objItem.lstUserProperties.Find(Function(p) String.Compare(p.Name, Name, True) = 0)
+    End Function
+
+    ''' <summary>
+    ''' A new empty user property; the folder keeps no field list, so AddToFolderFields does nothing.
+    ''' </summary>
+    Public Function Add(ByVal Name As String, ByVal Type As OlUserPropertyType, Optional ByVal AddToFolderFields As Boolean = True) As UserProperty
+        Add = New UserProperty(Name, Type, "")
+        objItem.lstUserProperties.Add(Add)
+    End Function
+End Class
+
+Public Class UserProperty
+    Public ReadOnly Property Name() As String
+    Public ReadOnly Property Type() As OlUserPropertyType
+    Friend strValue As String
+
+    Friend Sub New(ByVal strName As String, ByVal olType As OlUserPropertyType, ByVal strText As String)
+        Name = strName
+        Type = olType
+        strValue = strText
+    End Sub
+
+    Public Property Value() As Object
+        Get
+            Return OutlookItem.FromText(strValue, Type)
+        End Get
+        Set(ByVal objValue As Object)
+            strValue = OutlookItem.ToText(objValue)
+        End Set
+    End Property
+End Class
+
+''' <summary>
+''' Enumeration runs over the attachments as they were when it began, so they may be deleted in a
+''' For Each.
+''' </summary>
+Public Class Attachments
+    Implements IEnumerable
+    Private objItem As OutlookItem
+
+    Friend Sub New(ByVal objParent As OutlookItem)
+        objItem = objParent
+    End Sub
+
+    Public ReadOnly Property Count() As Integer
+        Get
+            Return objItem.lstAttachments.Count
+        End Get
+    End Property
+
+    Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+        Return New List(Of Attachment)(objItem.lstAttachments).GetEnumerator()
+    End Function
+End Class
+
+''' <summary>
+''' An attachment: a file named relative to the mailbox file, and the content id an HTML body
+''' refers to as cid: (PR_ATTACH_CONTENT_ID).
+''' </summary>
+Public Class Attachment
+    Private Const PR_ATTACH_CONTENT_ID As Integer = &H3712001E
+    Private objItem As OutlookItem
+    Friend strFile As String
+    Friend strContentID As String
+
+    Friend Sub New(ByVal objParent As OutlookItem, ByVal strFileName As String, ByVal strCID As String)
+        objItem = objParent
+        strFile = strFileName
+        strContentID = strCID
+    End Sub
+
+    Public ReadOnly Property FileName() As String
+        Get
+            Return Path.GetFileName(strFile)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A MAPI property by its tag; only the content id is kept.
+    ''' </summary>
+    Public Function Fields(ByVal PropTag As Integer) As Object
+        If PropTag = PR_ATTACH_CONTENT_ID Then Return strContentID
+        Return Nothing
+    End Function
+
+    Public Sub SaveAsFile(ByVal Path As String)
+        File.Copy(objItem.objMailbox.FullPath(strFile), Path, True)
+    End Sub
+
+    Public Sub Delete()
+        objItem.lstAttachments.Remove(Me)
+    End Sub
+End Class

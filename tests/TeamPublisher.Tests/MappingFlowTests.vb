@@ -1,0 +1,153 @@
+Imports System.Linq
+Imports System.Reflection
+Imports System.Xml
+Imports TeamPublisherHelper
+
+''' <summary>
+''' The Admin's folder and common mappings as the mapping dialogs store them through cTeamSettings in
+''' the settings item of the SharePoint stand-in (strTPS1..strTPS5 per item type, strTPS6 per folder),
+''' under a test application code whose registry key is removed afterwards.
+''' </summary>
+Public Class MappingFlowTests
+    Implements IDisposable
+
+    Private objServer As New SharePointStandIn.cSharePointServer
+    Private strBaseURL As String
+    Private strOldAppCode As String = APP_CODE
+    Private objCloser As New cDialogCloser
+
+    Public Sub New()
+        Dim objProbe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        objProbe.Start()
+        Dim intPort As Integer = CType(objProbe.LocalEndpoint, Net.IPEndPoint).Port
+        objProbe.Stop()
+        objServer.DataFile = ""
+        objServer.UserName = ""
+        objServer.Start(intPort)
+        strBaseURL = "http://127.0.0.1:" & intPort
+        mSharePoint.UserName = ""
+        mSharePoint.Password = ""
+        APP_CODE = "TPSTestMap"
+        DefaultFolderMode = 0
+        objMySettings = New cMySettings With {.SharePointSettingsSiteURL = strBaseURL, .HideProgressBar = 1}
+        objTeamSettings = New cTeamSettings
+        Assert.True(objTeamSettings.ReadSettingsData())
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        objCloser.Dispose()
+        objServer.Stop()
+        mRegistry.DeleteKey(Microsoft.Win32.RegistryHive.CurrentUser, "Software\PeldeNor\TPSTestMap")
+        APP_CODE = strOldAppCode
+        DefaultFolderMode = 0
+        objTeamSettings = Nothing
+        objMySettings = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' A configured list of the team site's list "Cases" with the given folder (or none) and mappings.
+    ''' </summary>
+    Private Function fncList(ByVal strEntryID As String, ByVal strFolderPath As String, ByVal strFields As String) As cConfiguredList
+        fncList = New cConfiguredList With {.EntryID = strEntryID, .strFolderPath = strFolderPath, .ListSiteURL = strBaseURL & "/sites/team",
+                                            .ListName = "Cases", .ListGUID = "", .Mappings = New cMappings, .blnFolderSpecific = strEntryID <> ""}
+        fncList.Mappings.FromString(strFields)
+    End Function
+
+    Private Sub subAdd(ByVal objLists As cConfiguredLists, ByVal objList As cConfiguredList)
+        If objList.blnFolderSpecific Then
+            objLists.DicList.Add(GetKeyNameFolder(objList.EntryID, objList.ListSiteURL, objList.ListName), objList)
+        Else
+            objLists.DicList.Add(GetKeyName(objList.ListSiteURL, objList.ListName), objList)
+        End If
+    End Sub
+
+    Private Function fncStored(ByVal strColumn As String) As String
+        Return CType(objServer.Data.SelectSingleNode("//List[@Title='TeamPublisherSettings']/Item[@ows_ID='1']"), XmlElement).GetAttribute("ows_" & strColumn)
+    End Function
+
+    ''' <summary>
+    ''' Reads the settings item anew, as the next start of the Admin does.
+    ''' </summary>
+    Private Sub subReadAgain()
+        objTeamSettings = New cTeamSettings
+        Assert.True(objTeamSettings.ReadSettingsData())
+    End Sub
+
+    <Fact>
+    Public Sub FolderMapping_ComesBackThroughReadSettingsDataAndReachesTheClient()
+        subAdd(objTeamSettings.objConfiguredLists, fncList("F1", "\\Mailbox\Inbox", "Subject;Title:Body;Notes"))
+        objTeamSettings.SaveConfiguredList("strTPS6", objTeamSettings.objConfiguredLists.ToStringValues)
+
+        subReadAgain()
+        Dim strKey As String = GetKeyNameFolder("F1", strBaseURL & "/sites/team", "Cases")
+        Dim objRead As cConfiguredList = objTeamSettings.GetConfigureListFromKey(strKey)
+        Assert.True(objRead.blnFolderSpecific)
+        Assert.Equal("Notes", objRead.Mappings.GetSharePointField("Body"))
+        Assert.Equal("", fncStored("strTPS1"))
+
+        Dim objClient As New cGlobalSettings
+        objClient.ReadGeneralSettings()
+        Assert.Equal("Title", objClient.GetConfigureListFromKey(strKey).Mappings.GetSharePointField("Subject"))
+    End Sub
+
+    <Fact>
+    Public Sub RemoveFolderConfiguredList_TakesOnlyThatListOffTheServer()
+        subAdd(objTeamSettings.objConfiguredLists, fncList("F1", "\\Mailbox\Inbox", "Subject;Title"))
+        subAdd(objTeamSettings.objConfiguredLists, fncList("F2", "\\Mailbox\Cases", "Subject;Title"))
+        objTeamSettings.SaveConfiguredList("strTPS6", objTeamSettings.objConfiguredLists.ToStringValues)
+        Dim strKey As String = GetKeyNameFolder("F1", strBaseURL & "/sites/team", "Cases")
+
+        Assert.True(objTeamSettings.RemoveFolderConfiguredListFromSharePoint(strKey))
+        Assert.False(objTeamSettings.RemoveFolderConfiguredListFromSharePoint(strKey))
+
+        Assert.DoesNotContain("F1|", fncStored("strTPS6"))
+        subReadAgain()
+        Assert.Equal({GetKeyNameFolder("F2", strBaseURL & "/sites/team", "Cases")}, objTeamSettings.objConfiguredLists.DicList.Keys)
+    End Sub
+
+    ''' <summary>
+    ''' The same list mapped for mail and for tasks: the type chosen in fChooseCommonLists is the one
+    ''' read, saved and deleted.
+    ''' </summary>
+    <Fact>
+    Public Sub CommonMapping_IsSavedReadAndDeletedForTheChosenTypeOnly()
+        Dim fCommon As New fCommonMappings
+        subAdd(objTeamSettings.objConfiguredListsMail, fncList("", "", "Subject;Title"))
+        fCommon.SaveConfiguredListsToSharePointSettings(enDefaultFolderMode.MailFolder, objTeamSettings.objConfiguredListsMail)
+        subAdd(objTeamSettings.objConfiguredListsTask, fncList("", "", "Subject;Notes"))
+        fCommon.SaveConfiguredListsToSharePointSettings(enDefaultFolderMode.TaskFolder, objTeamSettings.objConfiguredListsTask)
+        fCommon.Dispose()
+
+        subReadAgain()
+        Dim strKey As String = GetKeyName(strBaseURL & "/sites/team", "Cases")
+        DefaultFolderMode = enDefaultFolderMode.TaskFolder
+        Assert.Equal("Notes", objTeamSettings.GetCommonConfigureListFromKey(strKey).Mappings.GetSharePointField("Subject"))
+
+        Dim fChoose As New fChooseCommonLists
+        GetType(Form).GetMethod("OnLoad", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fChoose, {EventArgs.Empty})
+        Assert.True(GetType(fChooseCommonLists).GetMethod("DeleteCommonMapping", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fChoose, {strKey}))
+        fChoose.Dispose()
+
+        Assert.Equal("", fncStored("strTPS3"))
+        Assert.NotEqual("", fncStored("strTPS1"))
+        subReadAgain()
+        Assert.Empty(objTeamSettings.objConfiguredListsTask.DicList)
+        Assert.True(objTeamSettings.objConfiguredListsMail.DicList.ContainsKey(strKey))
+    End Sub
+
+    ''' <summary>
+    ''' "Copy from another folder" offers the lists that folder has in the team settings (strTPS6).
+    ''' </summary>
+    <Fact>
+    Public Sub ChooseMapping_OffersThePickedFolderListsOnly()
+        subAdd(objTeamSettings.objConfiguredLists, fncList("F1", "\\Mailbox\Inbox", "Subject;Title"))
+        subAdd(objTeamSettings.objConfiguredLists, fncList("F2", "\\Mailbox\Cases", "Subject;Title"))
+        Dim fChoose As New fChooseMapping With {.FolderPath = "\\Mailbox\Cases", .FolderName = "Cases"}
+
+        fChoose.Load_ConfiguredLists()
+
+        Dim lvLists As ListView = fChoose.Controls.Find("lvLists", True).Single()
+        Assert.Equal(GetKeyNameFolder("F2", strBaseURL & "/sites/team", "Cases"), Assert.Single(lvLists.Items.Cast(Of ListViewItem)).Tag)
+        fChoose.Dispose()
+    End Sub
+End Class
