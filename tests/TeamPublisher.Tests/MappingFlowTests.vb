@@ -123,8 +123,13 @@ Public Class MappingFlowTests
         DefaultFolderMode = enDefaultFolderMode.TaskFolder
         Assert.Equal("Notes", objTeamSettings.GetCommonConfigureListFromKey(strKey).Mappings.GetSharePointField("Subject"))
 
+        ' Opened from an appointment folder (no lists), then switched to Task in the combo.
+        DefaultFolderMode = enDefaultFolderMode.AppointmentFolder
         Dim fChoose As New fChooseCommonLists
         GetType(Form).GetMethod("OnLoad", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fChoose, {EventArgs.Empty})
+        Assert.False(fChoose.Controls.Find("optExisting", True).Single().Enabled)
+        CType(fChoose.Controls.Find("cbTypes", True).Single(), ComboBox).SelectedIndex = 2
+        Assert.True(fChoose.Controls.Find("optExisting", True).Single().Enabled)
         Assert.True(GetType(fChooseCommonLists).GetMethod("DeleteCommonMapping", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fChoose, {strKey}))
         fChoose.Dispose()
 
@@ -149,5 +154,48 @@ Public Class MappingFlowTests
         Dim lvLists As ListView = fChoose.Controls.Find("lvLists", True).Single()
         Assert.Equal(GetKeyNameFolder("F2", strBaseURL & "/sites/team", "Cases"), Assert.Single(lvLists.Items.Cast(Of ListViewItem)).Tag)
         fChoose.Dispose()
+    End Sub
+End Class
+
+''' <summary>
+''' The Outlook fields fMappings offers for a folder's first item, from the Outlook stand-in.
+''' </summary>
+Public Class FolderFieldsTests
+    Implements IDisposable
+
+    Private strMailbox As String = IO.Path.Combine(IO.Path.GetTempPath(), "tps-fields-" & Guid.NewGuid().ToString("N") & ".xml")
+    Private strOldMailbox As String = Environment.GetEnvironmentVariable("TPS_OUTLOOK_MAILBOX")
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        oua = Nothing
+        ounCurrNameSpace = Nothing
+        Environment.SetEnvironmentVariable("TPS_OUTLOOK_MAILBOX", strOldMailbox)
+        IO.File.Delete(strMailbox)
+    End Sub
+
+    <Fact>
+    Public Sub FirstItem_OffersTextFieldsSuchAsSubject()
+        IO.File.WriteAllText(strMailbox, "<mailbox user='T'><store id='S1' name='Mailbox'><folder id='F1' name='Inbox' default='olFolderInbox'>" &
+                             "<item id='M1'><Subject>Report</Subject></item></folder></store></mailbox>")
+        Environment.SetEnvironmentVariable("TPS_OUTLOOK_MAILBOX", strMailbox)
+        oua = Nothing
+        ounCurrNameSpace = Nothing
+        subGetRootCurrent(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderCalendar)
+        LoadSupportFields()
+        Dim fMapping As New fMappings With {.ConfigureListSetting = New cConfiguredList With {.strFormType = "0"}}
+        GetType(fMappings).GetField("objFolder", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(fMapping, ounCurrNameSpace.GetFolderFromID("F1", "S1"))
+
+        fMapping.LoadFields()
+
+        Dim objGrid As AxFPUSpreadADO.AxfpSpread = fMapping.Controls.Find("FPS", True).Single()
+        Dim lstFields As New List(Of String)
+        For intRow As Integer = 1 To objGrid.DataRowCnt
+            Dim vText As Object = ""
+            objGrid.GetText(1, intRow, vText)
+            lstFields.Add(vText)
+        Next
+        Assert.Contains("Subject", lstFields)
+        Assert.Contains("CreationTime", lstFields)
+        fMapping.Dispose()
     End Sub
 End Class

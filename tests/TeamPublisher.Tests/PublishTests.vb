@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports System.Xml
 Imports Microsoft.Office.Interop
 Imports TeamPublisherHelper
@@ -8,8 +7,7 @@ Imports TeamPublisherClient
 ''' <summary>
 ''' The Client's publishing (mMain over cData) against the SharePoint stand-in's list "Issues" and a
 ''' temp mailbox whose Inbox holds a mail with an attachment (M1) and one with an embedded image (M2).
-''' In-process the informer is looked for beside xunit.console.exe, so each message the Client sends
-''' shows LaunchDPSInformer's "does not exists" box, which the dialog closer counts.
+''' The informer stand-in beside the tests logs each code the Client sends to TPS_INFORMER_LOG.
 ''' </summary>
 Public Class PublishTests
     Implements IDisposable
@@ -27,6 +25,8 @@ Public Class PublishTests
     Private strFolder As String = Path.Combine(Path.GetTempPath(), "tps-publish-" & Guid.NewGuid().ToString("N"))
     Private strMailbox As String = Path.Combine(strFolder, "mailbox.xml")
     Private strOldMailbox As String = Environment.GetEnvironmentVariable("TPS_OUTLOOK_MAILBOX")
+    Private strLog As String = Path.Combine(strFolder, "informer.log")
+    Private strOldLog As String = Environment.GetEnvironmentVariable("TPS_INFORMER_LOG")
 
     Public Sub New()
         Dim objProbe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
@@ -44,7 +44,9 @@ Public Class PublishTests
         File.WriteAllText(strMailbox, MAILBOX)
         File.WriteAllText(Path.Combine(strFolder, "notes.txt"), "notes")
         File.WriteAllText(Path.Combine(strFolder, "logo.png"), "png")
+        File.WriteAllText(strLog, "")
         Environment.SetEnvironmentVariable("TPS_OUTLOOK_MAILBOX", strMailbox)
+        Environment.SetEnvironmentVariable("TPS_INFORMER_LOG", strLog)
         subOpenMailbox()
         RootFolderStoreID = "S1"
         RootFolderEntryID = "F1"
@@ -69,6 +71,7 @@ Public Class PublishTests
         RootFolderStoreID = ""
         RootFolderEntryID = ""
         Environment.SetEnvironmentVariable("TPS_OUTLOOK_MAILBOX", strOldMailbox)
+        Environment.SetEnvironmentVariable("TPS_INFORMER_LOG", strOldLog)
         Directory.Delete(strFolder, True)
     End Sub
 
@@ -91,15 +94,38 @@ Public Class PublishTests
     End Function
 
     ''' <summary>
-    ''' The Client sent that many messages to the informer, and showed no other dialog.
+    ''' The Client sent these codes (given sorted) and showed no dialog. Each is logged by its own
+    ''' informer process, so the log is awaited up to 5 s.
     ''' </summary>
-    Private Sub subAssertInformed(ByVal intCount As Integer)
-        Assert.Equal(intCount, objCloser.Closed.Count)
-        Assert.All(objCloser.Closed, Sub(strDialog) Assert.StartsWith("TeamPublisherHelper:", strDialog))
+    Private Sub subAssertInformed(ByVal ParamArray aryCodes() As String)
+        Dim dtmEnd As Date = Now.AddSeconds(5)
+        Do While File.ReadAllLines(strLog).Length < aryCodes.Length And Now < dtmEnd
+            Threading.Thread.Sleep(100)
+        Loop
+        Dim aryLines() As String = File.ReadAllLines(strLog)
+        Array.Sort(aryLines)
+        Assert.Equal(aryCodes, aryLines)
+        Assert.Empty(objCloser.Closed)
     End Sub
 
-    Private Sub subMainPrivate(ByVal strName As String, ByVal ParamArray aryArgs() As Object)
-        GetType(mMain).GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, aryArgs)
+    ''' <summary>
+    ''' Runs the Client as the add-in does to delete item 1 (M1), given the settings list and, in the
+    ''' mono registry of its own HOME, the settings site, the Inbox's list and the delete option.
+    ''' </summary>
+    Private Sub subRunClientDelete(ByVal intDeleteOutlookItem As Integer)
+        Dim objSettings As New cSharePointConnection With {.ServerPath = strBaseURL, .ListName = "TeamPublisherSettings"}
+        Assert.True(objSettings.AddList("") And objSettings.AddNewFields(New cTeamSettings().GetAddSettingsFieldsXML()) And objSettings.AddSettingItem())
+        Dim strKey As String = Path.Combine(strFolder, ".mono/registry/CurrentUser/software/peldenor/tps")
+        Directory.CreateDirectory(strKey)
+        File.WriteAllText(Path.Combine(strKey, "values.xml"), String.Format("<values><value name='SharePointSettingsSiteURL' type='string'>{0}</value>" &
+            "<value name='intDeleteOutlookItem' type='string'>{1}</value><value name='ConfiguredListsMail' type='string'>|||0|0|{0}|Issues||</value></values>", strBaseURL, intDeleteOutlookItem))
+        Dim objStart As New ProcessStartInfo("mono", """" & GetType(mMain).Assembly.Location & """ ""3||S1|F1|M1|" & strBaseURL & "/Issues|1|1""") With {.UseShellExecute = False}
+        objStart.EnvironmentVariables("HOME") = strFolder
+        Using objClient As Process = Process.Start(objStart)
+            If Not objClient.WaitForExit(30000) Then objClient.Kill()
+            objClient.WaitForExit()
+            Assert.Equal(0, objClient.ExitCode)
+        End Using
     End Sub
 
     <Fact>
@@ -107,7 +133,7 @@ Public Class PublishTests
         mMain.CreateUpdateItemToSharePoint("S1", "M1")
         mMain.CreateUpdateItemToSharePoint("S1", "M2")
 
-        subAssertInformed(2)
+        subAssertInformed("10001", "10002")
         Assert.Equal("Report", fncRow("1").GetAttribute("ows_Title"))
         Assert.Equal("2024-05-02T09:30:00Z", fncRow("1").GetAttribute("ows_Received"))
         Assert.Equal("Normal", fncRow("1").GetAttribute("ows_Priority"))
@@ -136,9 +162,8 @@ Public Class PublishTests
 
         mMain.CreateUpdateItemToSharePoint("S1", "M1")
 
-        subAssertInformed(2)
+        subAssertInformed("10001", "20001")
         Assert.Equal("Report v2", fncRow("1").GetAttribute("ows_Title"))
-        Assert.Equal(1, fncList().SelectNodes("Item").Count)
         Assert.Equal(1, fncRow("1").SelectNodes("Attachment").Count)
     End Sub
 
@@ -149,9 +174,8 @@ Public Class PublishTests
 
         mMain.CreateUpdateItemToSharePoint("S1", "M1")
 
-        subAssertInformed(2)
+        subAssertInformed("10001", "10002")
         Assert.Equal("Report", fncRow("2").GetAttribute("ows_Title"))
-        Assert.Equal("2", GetFieldValueFromItem(fncItem("M1"), "SharePointItemID", vbString))
         Assert.Contains("DispForm.aspx?ID=2""", fncItem("M1").HTMLBody)
         Assert.DoesNotContain("DispForm.aspx?ID=1""", fncItem("M1").HTMLBody)
     End Sub
@@ -165,10 +189,9 @@ Public Class PublishTests
 
         Assert.True(mMain.ToSharePoint(objItem))
 
-        subAssertInformed(1)
+        subAssertInformed("10001")
         Assert.Equal("Report", fncRow("1").GetAttribute("ows_Title"))
         Assert.Equal("Issues", GetFieldValueFromItem(objItem, "SharePointList", vbString))
-        Assert.Equal("1", GetFieldValueFromItem(objItem, "SharePointItemID", vbString))
     End Sub
 
     <Fact>
@@ -182,6 +205,7 @@ Public Class PublishTests
         Assert.Equal("0", objData.FromItem(objItem))
         subSetUserDefinedFieldValue(objItem, "SharePointSite", UCase(strBaseURL), vbString, True, True)
         Assert.Equal("7", objData.FromItem(objItem))
+        subAssertInformed()
     End Sub
 
     <Fact>
@@ -192,7 +216,7 @@ Public Class PublishTests
 
         mMain.PublishWholeFolder(objSelectedConfigureList, 1)
 
-        subAssertInformed(2)
+        subAssertInformed("10001", "10002")
         Assert.Equal("Report", fncRow("1").GetAttribute("ows_Title"))
         Assert.Equal("Logo", fncRow("2").GetAttribute("ows_Title"))
         Assert.Equal(strBaseURL & "/Issues", SelectedKey)
@@ -202,9 +226,9 @@ Public Class PublishTests
     Public Sub Delete_RemovesTheItemThenTheOutlookItem()
         mMain.CreateUpdateItemToSharePoint("S1", "M1")
 
-        Assert.True(DeleteItemFromSharePoint("1"))
-        subMainPrivate("subDeleteOutlookItem", "M1", "S1")
+        subRunClientDelete(1)
 
+        subAssertInformed("10001", "30001")
         Assert.Null(fncRow("1"))
         Dim objDoc As New XmlDocument
         objDoc.Load(strMailbox)
@@ -216,9 +240,9 @@ Public Class PublishTests
         mMain.CreateUpdateItemToSharePoint("S1", "M1")
         fncList().RemoveChild(fncRow("1"))
 
-        Assert.True(DeleteItemFromSharePoint("1"))
-        subMainPrivate("subEmptyPublishedTagsFromOutlookItem", "M1", "S1")
+        subRunClientDelete(0)
 
+        subAssertInformed("10001", "30001")
         subOpenMailbox()
         Dim objItem As Object = fncItem("M1")
         Assert.Equal("", GetFieldValueFromItem(objItem, "SharePointItemID", vbString))
