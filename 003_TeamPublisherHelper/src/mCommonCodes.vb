@@ -70,9 +70,9 @@ L0:
         Dim strTemp As String
         Dim lngTemp As Integer
         strTemp = AddHTTPToSite(strRawSite)
-        lngTemp = InStr(7, strTemp, "/")
+        lngTemp = InStr(9, strTemp, "/")
         If lngTemp > 0 Then
-            strTemp = Left(strTemp, 7 + lngTemp)
+            strTemp = Left(strTemp, lngTemp)
         End If
         GetRootSiteURL = strTemp
         Err.Clear()
