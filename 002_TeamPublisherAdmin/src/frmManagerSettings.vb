@@ -12,7 +12,7 @@ Public Class frmManagerSettings
         Exit Sub
 
 LocalError:
-        subGlobalErrorHandler(Err.Description, Err.Number, Erl, "ManagerSettings.cmdSave_Click")
+        subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmManagerSettings.cmdSave_Click")
     End Sub
 
     ''' <summary>

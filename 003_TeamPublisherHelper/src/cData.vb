@@ -52,9 +52,6 @@ L0:
         Dim strReturn As String
 
         objSafeItem = GetSafeObject(objItem)
-        If objSafeItem Is Nothing Then
-            objSafeItem = objItem
-        End If
 
         For Each objMapping In objSelectedConfigureList.Mappings.dicList.Values
             If objMapping.OutlookField = "HTMLBody" And blnCreateHTML Then

@@ -20,7 +20,7 @@ Public Class fLicense
         End If
         Exit Sub
 L0:
-        subGlobalErrorHandler(Err.Description, Err.Number, Erl, "License.cmdOK_Click")
+        subGlobalErrorHandler(Err.Description, Err.Number, Erl, "fLicense.cmdOK_Click")
     End Sub
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click

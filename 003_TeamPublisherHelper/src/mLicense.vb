@@ -10,7 +10,7 @@ Imports System.Security.Cryptography
 Public Module mLicense
     Public strLicenseXML As String = ""
     ' The registered licence read from strLicenseXML, or the one fLicense is storing.
-    Public objLicense As New cLicense
+    Public objLicense As cLicense
 
     Private Const TRIAL_DAYS As Integer = 30
     ' Public half only; the private half is not kept anywhere.
@@ -46,7 +46,7 @@ Public Module mLicense
         subMarkItem = xmlDoc.OuterXml
         Exit Function
 L0:
-        subGlobalErrorHandler(Err.Description, Err.Number, Erl, "License.subMarkItem")
+        subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mLicense.subMarkItem")
     End Function
 
     ''' <summary>
@@ -77,7 +77,7 @@ L0:
         End If
         Exit Function
 L0:
-        subGlobalErrorHandler(Err.Description, Err.Number, Erl, "License.subGetLicense")
+        subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mLicense.subGetLicense")
     End Function
 
     ''' <summary>

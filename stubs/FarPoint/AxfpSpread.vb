@@ -256,10 +256,7 @@ Namespace AxFPUSpreadADO
             End Set
         End Property
 
-        Public Property ColWidth(ByVal lCol As Integer) As Double
-            Get
-                Return dgvGrid.Columns(lCol - 1).Width * TWIPS_PER_PIXEL
-            End Get
+        Public WriteOnly Property ColWidth(ByVal lCol As Integer) As Double
             Set(ByVal value As Double)
                 dgvGrid.Columns(lCol - 1).Width = CInt(value / TWIPS_PER_PIXEL)
             End Set

@@ -26,21 +26,15 @@ Public Class Application
         Return objNameSpace
     End Function
 
-    Public ReadOnly Property Session() As [NameSpace]
-        Get
-            Return GetNamespace("MAPI")
-        End Get
-    End Property
-
     ''' <summary>
     ''' A new unsaved item; Save puts it in the default folder of its type.
     ''' </summary>
     Public Function CreateItem(ByVal ItemType As OlItemType) As Object
-        Return OutlookItem.NewItem(Session.objMailbox, ItemType, Nothing)
+        Return OutlookItem.NewItem(GetNamespace("MAPI").objMailbox, ItemType, Nothing)
     End Function
 
     Public Function ActiveExplorer() As Explorer
-        Return New Explorer(Session)
+        Return New Explorer(GetNamespace("MAPI"))
     End Function
 End Class
 

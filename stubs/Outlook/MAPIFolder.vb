@@ -17,12 +17,6 @@ Public Class MAPIFolder
         End Get
     End Property
 
-    Public ReadOnly Property StoreID() As String
-        Get
-            Return objMailbox.StoreOf(xmlFolder).GetAttribute("id")
-        End Get
-    End Property
-
     Public ReadOnly Property Name() As String
         Get
             Return xmlFolder.GetAttribute("name")
@@ -76,7 +70,7 @@ Public Class MAPIFolder
 End Class
 
 ''' <summary>
-''' Subfolders, by 1-based index or by name.
+''' Subfolders, by name.
 ''' </summary>
 Public Class Folders
     Implements IEnumerable
@@ -95,21 +89,12 @@ Public Class Folders
         Next
     End Function
 
-    Public ReadOnly Property Count() As Integer
+    Default Public ReadOnly Property Item(ByVal Name As String) As MAPIFolder
         Get
-            Return List.Count
-        End Get
-    End Property
-
-    Default Public ReadOnly Property Item(ByVal Index As Object) As MAPIFolder
-        Get
-            If TypeOf Index Is String Then
-                For Each objFolder As MAPIFolder In List()
-                    If String.Compare(objFolder.Name, Index, True) = 0 Then Return objFolder
-                Next
-                Throw New Exception("The folder '" & Index & "' could not be found.")
-            End If
-            Return List()(Index - 1)
+            For Each objFolder As MAPIFolder In List()
+                If String.Compare(objFolder.Name, Name, True) = 0 Then Return objFolder
+            Next
+            Throw New Exception("The folder '" & Name & "' could not be found.")
         End Get
     End Property
 

@@ -24,23 +24,10 @@ Public Class PostItem
     Inherits OutlookItem
 End Class
 
-Public Class AppointmentItem
-    Inherits OutlookItem
-End Class
-
-Public Class TaskItem
-    Inherits OutlookItem
-End Class
-
-Public Class ContactItem
-    Inherits OutlookItem
-End Class
-
-Public Class JournalItem
-    Inherits OutlookItem
-End Class
-
-Public MustInherit Class OutlookItem
+''' <summary>
+''' Any item; only mail and post items have classes of their own, as only they are told apart.
+''' </summary>
+Public Class OutlookItem
     Inherits DynamicObject
 
     ' The built-in properties of each item type as Name:OlUserPropertyType.
@@ -63,14 +50,8 @@ Public MustInherit Class OutlookItem
                 NewItem = New MailItem
             Case OlItemType.olPostItem
                 NewItem = New PostItem
-            Case OlItemType.olAppointmentItem
-                NewItem = New AppointmentItem
-            Case OlItemType.olTaskItem
-                NewItem = New TaskItem
-            Case OlItemType.olContactItem
-                NewItem = New ContactItem
             Case Else
-                NewItem = New JournalItem
+                NewItem = New OutlookItem
         End Select
         NewItem.objMailbox = mb
         NewItem.intType = olType
@@ -152,19 +133,6 @@ Public MustInherit Class OutlookItem
         Return Nothing
     End Function
 
-    Friend Function GetValue(ByVal strName As String) As Object
-        Dim strField As String = FindField(strName)
-        If strField Is Nothing Then Throw New MissingMemberException(Me.GetType().Name, strName)
-        strName = Split(strField, ":")(0)
-        Return FromText(If(dicValues.ContainsKey(strName), dicValues(strName), ""), CInt(Split(strField, ":")(1)))
-    End Function
-
-    Friend Sub SetValue(ByVal strName As String, ByVal objValue As Object)
-        Dim strField As String = FindField(strName)
-        If strField Is Nothing Then Throw New MissingMemberException(Me.GetType().Name, strName)
-        dicValues(Split(strField, ":")(0)) = ToText(objValue)
-    End Sub
-
     ''' <summary>
     ''' A stored value as its type: dates (unset: 1/1/4501), numbers, yes/no, or text.
     ''' </summary>
@@ -189,23 +157,19 @@ Public MustInherit Class OutlookItem
     End Function
 
     Public Overrides Function TryGetMember(ByVal binder As GetMemberBinder, ByRef result As Object) As Boolean
-        If FindField(binder.Name) Is Nothing Then Return False
-        result = GetValue(binder.Name)
+        Dim strField As String = FindField(binder.Name)
+        If strField Is Nothing Then Return False
+        Dim strName As String = Split(strField, ":")(0)
+        result = FromText(If(dicValues.ContainsKey(strName), dicValues(strName), ""), CInt(Split(strField, ":")(1)))
         Return True
     End Function
 
     Public Overrides Function TrySetMember(ByVal binder As SetMemberBinder, ByVal value As Object) As Boolean
-        If FindField(binder.Name) Is Nothing Then Return False
-        SetValue(binder.Name, value)
+        Dim strField As String = FindField(binder.Name)
+        If strField Is Nothing Then Return False
+        dicValues(Split(strField, ":")(0)) = ToText(value)
         Return True
     End Function
-
-    Public ReadOnly Property EntryID() As String
-        Get
-            If xmlItem Is Nothing Then Return ""
-            Return xmlItem.GetAttribute("id")
-        End Get
-    End Property
 
     Public ReadOnly Property ItemProperties() As ItemProperties
         Get
@@ -232,7 +196,7 @@ Public MustInherit Class OutlookItem
         Dim xmlNew As XmlElement = objMailbox.objDoc.CreateElement("item")
         Dim xmlChild As XmlElement
 
-        xmlNew.SetAttribute("id", If(xmlItem Is Nothing, Mailbox.NewID(), EntryID))
+        xmlNew.SetAttribute("id", If(xmlItem Is Nothing, Mailbox.NewID(), xmlItem.GetAttribute("id")))
         For Each strName As String In dicValues.Keys
             xmlChild = xmlNew.AppendChild(objMailbox.objDoc.CreateElement(strName))
             If dicValues(strName) <> "" Then xmlChild.InnerText = dicValues(strName)

@@ -3,18 +3,17 @@
 Imports System.IO
 
 ''' <summary>
-''' The built-in properties of the item's type, then its user properties; 0-based or by name.
+''' The built-in properties of the item's type, then its user properties; 0-based.
 ''' </summary>
 Public Class ItemProperties
-    Implements IEnumerable
     Private lstProperties As New List(Of ItemProperty)
 
     Friend Sub New(ByVal objItem As OutlookItem)
         For Each strField As String In objItem.Fields()
-            lstProperties.Add(New ItemProperty(objItem, Split(strField, ":")(0), CInt(Split(strField, ":")(1)), False))
+            lstProperties.Add(New ItemProperty(Split(strField, ":")(0), CInt(Split(strField, ":")(1)), False))
         Next
         For Each objProperty As UserProperty In objItem.lstUserProperties
-            lstProperties.Add(New ItemProperty(objItem, objProperty.Name, objProperty.Type, True))
+            lstProperties.Add(New ItemProperty(objProperty.Name, objProperty.Type, True))
         Next
     End Sub
 
@@ -24,46 +23,23 @@ Public Class ItemProperties
         End Get
     End Property
 
-    Default Public ReadOnly Property Item(ByVal Index As Object) As ItemProperty
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As ItemProperty
         Get
-            If TypeOf Index Is String Then
-                Return lstProperties.Find(Function(p) String.Compare(p.Name, Index, True) = 0)
-            End If
             Return lstProperties(Index)
         End Get
     End Property
-
-    Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-        Return lstProperties.GetEnumerator()
-    End Function
 End Class
 
 Public Class ItemProperty
-    Private objItem As OutlookItem
     Public ReadOnly Property Name() As String
     Public ReadOnly Property Type() As OlUserPropertyType
     Public ReadOnly Property IsUserProperty() As Boolean
 
-    Friend Sub New(ByVal objParent As OutlookItem, ByVal strName As String, ByVal olType As OlUserPropertyType, ByVal blnUser As Boolean)
-        objItem = objParent
+    Friend Sub New(ByVal strName As String, ByVal olType As OlUserPropertyType, ByVal blnUser As Boolean)
         Name = strName
         Type = olType
         IsUserProperty = blnUser
     End Sub
-
-    Public Property Value() As Object
-        Get
-            If IsUserProperty Then Return objItem.UserProperties.Find(Name).Value
-            Return objItem.GetValue(Name)
-        End Get
-        Set(ByVal objValue As Object)
-            If IsUserProperty Then
-                objItem.UserProperties.Find(Name).Value = objValue
-            Else
-                objItem.SetValue(Name, objValue)
-            End If
-        End Set
-    End Property
 End Class
 
 Public Class UserProperties

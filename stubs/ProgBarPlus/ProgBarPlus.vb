@@ -48,26 +48,26 @@ Public Class ProgBarPlus
     End Enum
 
     Public BarColorBlend As cBlendItems
-    Public BarColorSolid As Color = Color.Blue
-    Public BarColorSolidB As Color = Color.White
+    Public BarColorSolid As Color
+    Public BarColorSolidB As Color
     Public BarLength As eBarLength
-    Public BarLengthValue As Short = 25
+    Public BarLengthValue As Short
     Public BarPadding As Padding
     Public BarStyleFill As eBarStyle
-    Public BarStyleHatch As HatchStyle = HatchStyle.SmallCheckerBoard
+    Public BarStyleHatch As HatchStyle
     Public BarStyleLinear As LinearGradientMode
     Public BarStyleTexture As Image
     Public BarStyleWrapMode As WrapMode
     Public BarType As eBarType
-    Public BorderWidth As Short = 1
+    Public BorderWidth As Short
     Public ReadOnly Corners As New cCorners
     Public CornersApply As eCornersApply
     Public CylonInterval As Short
     ''' <summary>
     ''' Pixels the bar moves at each tick of the timer.
     ''' </summary>
-    Public CylonMove As Single = 3
-    Public CylonRun As Boolean = True
+    Public CylonMove As Single
+    Public CylonRun As Boolean
     Public FillDirection As eFillDirection
     Public FocalPoints As cFocalPoints
     Public Orientation As eOrientation

@@ -4,36 +4,21 @@
 
 <System.Runtime.InteropServices.ProgId("Redemption.SafeMailItem")>
 Public Class SafeMailItem
-    Private objItem As Object
-
     ''' <summary>
     ''' The Outlook item wrapped.
     ''' </summary>
-    Public Property Item() As Object
+    Public Item As Object
+
+    Public ReadOnly Property Body() As String
         Get
-            Return objItem
+            Return Item.Body
         End Get
-        Set(ByVal objValue As Object)
-            objItem = objValue
-        End Set
     End Property
 
-    Public Property Body() As String
+    Public ReadOnly Property HTMLBody() As String
         Get
-            Return objItem.Body
+            Return Item.HTMLBody
         End Get
-        Set(ByVal strValue As String)
-            objItem.Body = strValue
-        End Set
-    End Property
-
-    Public Property HTMLBody() As String
-        Get
-            Return objItem.HTMLBody
-        End Get
-        Set(ByVal strValue As String)
-            objItem.HTMLBody = strValue
-        End Set
     End Property
 
     ''' <summary>
@@ -41,11 +26,11 @@ Public Class SafeMailItem
     ''' </summary>
     Public ReadOnly Property Attachments() As Object
         Get
-            Return objItem.Attachments
+            Return Item.Attachments
         End Get
     End Property
 
     Public Sub SaveAs(ByVal Path As String, ByVal Type As Object)
-        objItem.SaveAs(Path, Type)
+        Item.SaveAs(Path, Type)
     End Sub
 End Class

@@ -172,8 +172,7 @@ Public Class cSharePointServer
                 objRoot = fncNew("Results")
                 Dim objNewFields As XmlNode = objRoot.AppendChild(fncNew("NewFields"))
                 Dim objUpdateFields As XmlNode = objRoot.AppendChild(fncNew("UpdateFields"))
-                objRoot.AppendChild(fncNew("DeleteFields"))
-                For Each objNode In objCall.SelectNodes("*[local-name()='newFields']/Fields/Method")
+                        For Each objNode In objCall.SelectNodes("*[local-name()='newFields']/Fields/Method")
                     objList("Fields").AppendChild(fncFieldSchema(objList, objNode("Field"), True))
                     objNewFields.AppendChild(fncMethodResult(objNode, ERR_OK))
                 Next
@@ -300,13 +299,11 @@ Public Class cSharePointServer
         Dim objData As XmlElement = objReply.CreateElement("rs", "data", NS_RS)
         Dim objEq As XmlElement = objCall.SelectSingleNode("*[local-name()='query']/Query/Where/Eq")
         Dim objViewFields As XmlNode = objCall.SelectSingleNode("*[local-name()='viewFields']/ViewFields")
-        Dim intLimit As Integer = Val(fncParam(objCall, "rowLimit"))
         Dim intCount As Integer = 0
 
         objRoot.SetAttribute("xmlns:rs", NS_RS)
         objRoot.SetAttribute("xmlns:z", NS_ROWSET)
         For Each objItem As XmlElement In objList.SelectNodes("Item")
-            If intLimit > 0 And intCount >= intLimit Then Exit For
             If objEq Is Nothing OrElse LCase(objItem.GetAttribute("ows_" & objEq("FieldRef").GetAttribute("Name"))) = LCase(objEq("Value").InnerText) Then
                 objData.AppendChild(objReply.CreateWhitespace(vbLf & "   "))
                 objData.AppendChild(fncRow(objItem, objViewFields))

@@ -113,20 +113,7 @@ Public Class SharePointFieldsTests
     Implements IDisposable
 
     Private objServer As New SharePointStandIn.cSharePointServer
-    Private strBaseURL As String
-
-    Public Sub New()
-        Dim objProbe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        objProbe.Start()
-        Dim intPort As Integer = CType(objProbe.LocalEndpoint, Net.IPEndPoint).Port
-        objProbe.Stop()
-        objServer.DataFile = ""
-        objServer.UserName = ""
-        objServer.Start(intPort)
-        strBaseURL = "http://127.0.0.1:" & intPort
-        mSharePoint.UserName = ""
-        mSharePoint.Password = ""
-    End Sub
+    Private strBaseURL As String = fncStartServer(objServer)
 
     Public Sub Dispose() Implements IDisposable.Dispose
         objServer.Stop()

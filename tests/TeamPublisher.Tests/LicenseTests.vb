@@ -21,30 +21,20 @@ Public Class LicenseTests
     End Sub
 
     ''' <summary>
-    ''' Saves a licence whose trial started the given number of days ago, as the programs save it.
+    ''' A licence with a key that does not verify, saved as the programs save it: the trial runs 30
+    ''' days from its mark all the same.
     ''' </summary>
-    Private Sub subStoreLicense(ByVal intDaysAgo As Integer, ByVal strRegistered As String)
-        Dim strXML As String = "<License Mark=""" & Format(Today.AddDays(-intDaysAgo), "yyyyMMdd") & """" & strRegistered & " />"
-        objTeamSettings.objGeneralSettings.SetValue("tpsLinfo", mEncrypt.fncEncrypt(strXML))
-        Assert.True(objTeamSettings.SaveOtherSettingsToSharePointItem())
-    End Sub
-
     <Theory>
     <InlineData(29, True)>
     <InlineData(31, False)>
     Public Sub Trial_RunsThirtyDaysFromItsMark(ByVal intDaysAgo As Integer, ByVal blnRuns As Boolean)
-        subStoreLicense(intDaysAgo, "")
+        Dim strXML As String = "<License Mark=""" & Format(Today.AddDays(-intDaysAgo), "yyyyMMdd") & """ String=""TPS-1"" Email=""a@b.example"" Key=""" & UNSIGNED_KEY & """ />"
+        objTeamSettings.objGeneralSettings.SetValue("tpsLinfo", mEncrypt.fncEncrypt(strXML))
+        Assert.True(objTeamSettings.SaveOtherSettingsToSharePointItem())
 
         Assert.Equal(blnRuns, objSite.fncReadAgain())
 
         Assert.Equal(Not blnRuns, objSite.objCloser.Closed.Contains("Team Publisher: OK "))
-    End Sub
-
-    <Fact>
-    Public Sub UnverifiedKey_DoesNotExtendAnEndedTrial()
-        subStoreLicense(31, " String=""TPS-1"" Email=""a@b.example"" Key=""" & UNSIGNED_KEY & """")
-
-        Assert.False(objSite.fncReadAgain())
     End Sub
 
     <Fact>

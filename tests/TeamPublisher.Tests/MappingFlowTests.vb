@@ -12,21 +12,11 @@ Public Class MappingFlowTests
     Implements IDisposable
 
     Private objServer As New SharePointStandIn.cSharePointServer
-    Private strBaseURL As String
+    Private strBaseURL As String = fncStartServer(objServer)
     Private strOldAppCode As String = APP_CODE
     Private objCloser As New cDialogCloser
 
     Public Sub New()
-        Dim objProbe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        objProbe.Start()
-        Dim intPort As Integer = CType(objProbe.LocalEndpoint, Net.IPEndPoint).Port
-        objProbe.Stop()
-        objServer.DataFile = ""
-        objServer.UserName = ""
-        objServer.Start(intPort)
-        strBaseURL = "http://127.0.0.1:" & intPort
-        mSharePoint.UserName = ""
-        mSharePoint.Password = ""
         APP_CODE = "TPSTestMap"
         DefaultFolderMode = 0
         objMySettings = New cMySettings With {.SharePointSettingsSiteURL = strBaseURL, .HideProgressBar = 1}

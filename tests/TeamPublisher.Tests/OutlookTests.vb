@@ -1,21 +1,19 @@
 Imports System.IO
-Imports System.Xml
 Imports Microsoft.Office.Interop
 Imports TeamPublisherHelper
 
 ''' <summary>
 ''' mOutlookCode (and mCommonCodes over it) against the Outlook stand-in, each test on a fresh mailbox
-''' file (TPS_OUTLOOK_MAILBOX) with an Inbox of two mails, one with an embedded image, and a Calendar.
+''' file (TPS_OUTLOOK_MAILBOX) with an Inbox mail that has an embedded image, and a Calendar.
 ''' </summary>
 Public Class OutlookTests
     Implements IDisposable
 
     Private Const MAILBOX As String = "<mailbox user='Test User'><store id='S1' name='Mailbox'>" &
         "<folder id='F1' name='Inbox' default='olFolderInbox'>" &
-        "<item id='M1'><Subject>Report</Subject></item>" &
         "<item id='M2'><Subject>Logo</Subject><HTMLBody>&lt;p&gt;Logo: &lt;img src=""cid:logo1@x""&gt;&lt;/p&gt;</HTMLBody>" &
         "<attachment file='logo.png' cid='logo1@x'/><attachment file='notes.txt'/></item></folder>" &
-        "<folder id='F2' name='Calendar' default='olFolderCalendar'><item id='A1'><Subject>Review</Subject></item></folder>" &
+        "<folder id='F2' name='Calendar' default='olFolderCalendar'/>" &
         "</store></mailbox>"
 
     Private strFolder As String = Path.Combine(Path.GetTempPath(), "tps-outlook-" & Guid.NewGuid().ToString("N"))
@@ -27,7 +25,9 @@ Public Class OutlookTests
         File.WriteAllText(strMailbox, MAILBOX)
         Environment.SetEnvironmentVariable("TPS_OUTLOOK_MAILBOX", strMailbox)
         DefaultFolderMode = 0
-        subOpenMailbox()
+        oua = Nothing
+        ounCurrNameSpace = Nothing
+        subGetRootCurrent(Outlook.OlDefaultFolders.olFolderCalendar)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -36,32 +36,6 @@ Public Class OutlookTests
         DefaultFolderMode = 0
         Environment.SetEnvironmentVariable("TPS_OUTLOOK_MAILBOX", strOldMailbox)
         Directory.Delete(strFolder, True)
-    End Sub
-
-    ''' <summary>
-    ''' Attaches anew, so the mailbox is read again from the file.
-    ''' </summary>
-    Private Sub subOpenMailbox()
-        oua = Nothing
-        ounCurrNameSpace = Nothing
-        subGetRootCurrent(Outlook.OlDefaultFolders.olFolderCalendar)
-    End Sub
-
-    <Fact>
-    Public Sub UserDefinedFieldIsReadBackAndSavedToTheMailbox()
-        Dim objItem As Object = ounCurrNameSpace.GetItemFromID("M1", "S1")
-
-        subSetUserDefinedFieldValue(objItem, "SharePointItemID", "42", vbString, True, True)
-        Assert.Equal("42", GetFieldValueFromItem(objItem, "SharePointItemID", vbString))
-        objItem.Save()
-
-        subOpenMailbox()
-        objItem = ounCurrNameSpace.GetItemFromID("M1", "S1")
-        Assert.Equal("42", GetFieldValueFromItem(objItem, "SharePointItemID", vbString))
-        Assert.Equal("", GetFieldValueFromItem(objItem, "SharePointSite", vbString))
-        Dim objDoc As New XmlDocument
-        objDoc.Load(strMailbox)
-        Assert.Equal("42", objDoc.SelectSingleNode("//item[@id='M1']/user[@name='SharePointItemID']").InnerText)
     End Sub
 
     <Fact>

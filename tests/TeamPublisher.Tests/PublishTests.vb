@@ -21,7 +21,7 @@ Public Class PublishTests
 
     Private objServer As New SharePointStandIn.cSharePointServer
     Private objCloser As New cDialogCloser
-    Private strBaseURL As String
+    Private strBaseURL As String = fncStartServer(objServer)
     Private strFolder As String = Path.Combine(Path.GetTempPath(), "tps-publish-" & Guid.NewGuid().ToString("N"))
     Private strMailbox As String = Path.Combine(strFolder, "mailbox.xml")
     Private strOldMailbox As String = Environment.GetEnvironmentVariable("TPS_OUTLOOK_MAILBOX")
@@ -29,17 +29,6 @@ Public Class PublishTests
     Private strOldLog As String = Environment.GetEnvironmentVariable("TPS_INFORMER_LOG")
 
     Public Sub New()
-        Dim objProbe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        objProbe.Start()
-        Dim intPort As Integer = CType(objProbe.LocalEndpoint, Net.IPEndPoint).Port
-        objProbe.Stop()
-        objServer.DataFile = ""
-        objServer.UserName = ""
-        objServer.Start(intPort)
-        strBaseURL = "http://127.0.0.1:" & intPort
-        mSharePoint.UserName = ""
-        mSharePoint.Password = ""
-
         Directory.CreateDirectory(strFolder)
         File.WriteAllText(strMailbox, MAILBOX)
         File.WriteAllText(Path.Combine(strFolder, "notes.txt"), "notes")
@@ -140,7 +129,7 @@ Public Class PublishTests
         Assert.Equal("High", fncRow("2").GetAttribute("ows_Priority"))
         Assert.Equal("<html><head><title></title></head><p>Report</p>" & vbCrLf & "Anna", fncRow("1").GetAttribute("ows_Details"))
         Assert.Contains("<img src=""" & strBaseURL & "/Lists/Issues/Attachments/2/logo.png"">", fncRow("2").GetAttribute("ows_Details"))
-        Assert.Equal("notes.txt", fncRow("1").SelectSingleNode("Attachment/@Name").Value)
+        Assert.Equal("bm90ZXM=", fncRow("1").SelectSingleNode("Attachment[1][@Name='notes.txt']").InnerText)
         Assert.Equal("logo.png", fncRow("2").SelectSingleNode("Attachment/@Name").Value)
 
         subOpenMailbox()

@@ -11,21 +11,11 @@ Public Class cSettingsSite
 
     Public Const APP As String = "TPSTestSet"
     Public objServer As New SharePointStandIn.cSharePointServer
-    Public strSiteURL As String
+    Public strSiteURL As String = fncStartServer(objServer) & "/sites/team"
     Public objCloser As New cDialogCloser
     Private strOldAppCode As String = APP_CODE
 
     Public Sub New()
-        Dim objProbe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        objProbe.Start()
-        Dim intPort As Integer = CType(objProbe.LocalEndpoint, Net.IPEndPoint).Port
-        objProbe.Stop()
-        objServer.DataFile = ""
-        objServer.UserName = ""
-        objServer.Start(intPort)
-        strSiteURL = "http://127.0.0.1:" & intPort & "/sites/team"
-        mSharePoint.UserName = ""
-        mSharePoint.Password = ""
         APP_CODE = APP
         mLicense.strLicenseXML = ""
         objMySettings = New cMySettings With {.SharePointSettingsSiteURL = strSiteURL, .HideProgressBar = 1}
@@ -79,6 +69,7 @@ Public Class TeamSettingsTests
     <Fact>
     Public Sub Setup_CreatesListFieldsAndItem_AndReadMarksTheTrialOnce()
         Assert.True(objTeamSettings.SetupSettingsDataList())
+        Assert.Equal(Today, objTeamSettings.dtSettingsListCreatedDate)
 
         Dim objList As XmlElement = objSite.objServer.Data.SelectSingleNode("//Web[@Path='/sites/team']/List[@Title='TeamPublisherSettings']")
         Assert.Equal(10, objList.SelectNodes("Fields/Field[@Type='Note' and starts-with(@Name, 'strTPS')]").Count)

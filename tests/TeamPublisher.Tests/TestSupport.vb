@@ -38,3 +38,22 @@ Public Class cDialogCloser
         objTimer.Dispose()
     End Sub
 End Class
+
+Public Module mTestSupport
+    ''' <summary>
+    ''' Starts the SharePoint stand-in on a free port of 127.0.0.1, with no data file and no login,
+    ''' clears the Helper's credentials, and returns the stand-in's URL.
+    ''' </summary>
+    Public Function fncStartServer(ByVal objServer As SharePointStandIn.cSharePointServer) As String
+        Dim objProbe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        objProbe.Start()
+        Dim intPort As Integer = CType(objProbe.LocalEndpoint, Net.IPEndPoint).Port
+        objProbe.Stop()
+        objServer.DataFile = ""
+        objServer.UserName = ""
+        objServer.Start(intPort)
+        TeamPublisherHelper.mSharePoint.UserName = ""
+        TeamPublisherHelper.mSharePoint.Password = ""
+        Return "http://127.0.0.1:" & intPort
+    End Function
+End Module
