@@ -831,6 +831,9 @@ ErrHandler:
         End If
         fChooseList.ShowDialog()
 
+        ' Under mono, ShowDialog disables the other open forms and enables them again only when the
+        ' dialog is closed; the chooser is only hidden, so this form would stay disabled.
+        Me.Enabled = True
         Me.TopMost = True
         On Error Resume Next
         If Not (fChooseList Is Nothing) Then

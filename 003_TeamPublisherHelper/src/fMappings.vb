@@ -799,6 +799,9 @@ L0:
 
         fChooseList.ShowDialog()
 
+        ' Under mono, ShowDialog disables the other open forms and enables them again only when the
+        ' dialog is closed; the chooser is only hidden, so this form would stay disabled.
+        Me.Enabled = True
         Me.TopMost = True
 
         On Error Resume Next
@@ -1816,6 +1819,9 @@ L0:
         Loop
 L0:
 
+        ' Under mono, ShowDialog disables the other open forms and enables them again only when the
+        ' dialog is closed; fChooseMapping is only hidden, so this form would stay disabled.
+        Me.Enabled = True
         Me.Visible = True
 
         Me.TopMost = True
@@ -1888,6 +1894,8 @@ L1:
             End If
         End If
 
+        ' For mono's modal handling, as in CopyFromFolderPool.
+        Me.Enabled = True
         Me.Visible = True
         Me.TopMost = True
 
