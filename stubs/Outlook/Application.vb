@@ -39,7 +39,7 @@ Public Class Application
 End Class
 
 ''' <summary>
-''' The main window; it always shows the Inbox.
+''' The main window; it shows the folder whose EntryID is in TPS_OUTLOOK_CURRENT_FOLDER, else the Inbox.
 ''' </summary>
 Public Class Explorer
     Private objNameSpace As [NameSpace]
@@ -50,6 +50,8 @@ Public Class Explorer
 
     Public ReadOnly Property CurrentFolder() As MAPIFolder
         Get
+            Dim strEntryID As String = Environment.GetEnvironmentVariable("TPS_OUTLOOK_CURRENT_FOLDER")
+            If strEntryID <> "" Then Return objNameSpace.GetFolderFromID(strEntryID)
             Return objNameSpace.GetDefaultFolder(OlDefaultFolders.olFolderInbox)
         End Get
     End Property
