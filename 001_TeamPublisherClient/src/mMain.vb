@@ -566,6 +566,7 @@ subError:
     Dim objAttachments As Object
     Dim objAttach As Object
     Dim strDimention As String = ""
+    Dim intIndex As Integer
 
     If ouiSource Is Nothing Then
       Exit Sub
@@ -582,7 +583,9 @@ subError:
 
     If objAttachments.Count > 0 Then
 
-      For Each ouiAttach In objAttachments
+      ' From the last attachment back, so a delete does not shift the ones still to be read.
+      For intIndex = objAttachments.Count To 1 Step -1
+        ouiAttach = objAttachments.Item(intIndex)
 
         strDimention = ""
 

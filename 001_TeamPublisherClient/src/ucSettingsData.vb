@@ -122,9 +122,9 @@ errHandler:
                 If My.Computer.FileSystem.FileExists(strFilePath) Then
                     Dim strPath As String
                     strPath = My.Computer.FileSystem.ReadAllText(strFilePath)
-                    ' The file text is used as is, including any trailing line break, and is not
-                    ' checked until Test or Save.
-                    SettingsURL = strPath
+                    ' The file text, less the line break it may end with, is not checked until Test
+                    ' or Save.
+                    SettingsURL = strPath.Trim()
                     DisplayFriendlySettingsURL()
                 End If
             End If

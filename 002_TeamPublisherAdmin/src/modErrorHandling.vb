@@ -13,6 +13,8 @@ Module modErrorHandling
     End Function
 
     Public Sub subGlobalErrorHandler(ByVal strErrorDescription As String, ByVal intErrorNumber As Long, ByVal intErrorLine As Integer, ByVal strSubRoutine As String)
+        ' Read before On Error and Err.Clear reset the Err object of the error being reported.
+        Dim strErrorSource As String = Err.Source
 
         On Error GoTo LocalError
 
@@ -29,7 +31,7 @@ Module modErrorHandling
         strErrorMessage = strErrorMessage & "In Outlook version: " & mOutlookCode.OutlookVersion() & vbNewLine
         strErrorMessage = strErrorMessage & "At Line: " & intErrorLine & vbNewLine
         strErrorMessage = strErrorMessage & "In Function: " & strSubRoutine & vbNewLine
-        strErrorMessage = strErrorMessage & "Source: " & Err.Source & vbNewLine
+        strErrorMessage = strErrorMessage & "Source: " & strErrorSource & vbNewLine
         strErrorMessage = strErrorMessage & "Exception Number: " & intErrorNumber & vbNewLine
         strErrorMessage = strErrorMessage & "Exception Description: " & strErrorDescription & vbNewLine
         strErrorMessage = strErrorMessage & "OS:" & My.Computer.Info.OSVersion & " (" & My.Computer.Info.OSPlatform & ")" & vbNewLine

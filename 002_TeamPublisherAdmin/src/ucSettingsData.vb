@@ -65,6 +65,7 @@ VBRig_ErrorHandler:
     End Sub
     Public Function SaveGlobalSettings() As Boolean
         On Error GoTo VBRig_ErrorHandler
+        Dim strStoredSettingsURL As String = TeamPublisherHelper.mVariables.objMySettings.SharePointSettingsSiteURL
         ' Only a non-empty site that differs from the stored one, ignoring case and outer spaces,
         ' triggers setup and sync. Otherwise this returns True without touching SharePoint.
         If Trim(UCase(SettingsURL)) <> Trim(UCase(TeamPublisherHelper.mVariables.objMySettings.SharePointSettingsSiteURL)) And SettingsURL <> "" Then
@@ -73,13 +74,14 @@ VBRig_ErrorHandler:
                 TeamPublisherHelper.mVariables.objTeamSettings = New TeamPublisherHelper.cTeamSettings
             End If
             ' The new address is already in objMySettings at this point, but it is only persisted
-            ' and synced if the list could be set up or reached.
+            ' and synced if the list could be set up or reached; otherwise the stored one is put back.
             If TeamPublisherHelper.mVariables.objTeamSettings.SetupSettingsDataList = True Then
                 TeamPublisherHelper.mVariables.objMySettings.SaveSettings()
                 TeamPublisherHelper.mCommonCodes.SyncTeamSettingsFromSharePointList()
                 SaveGlobalSettings = True
             Else
                 lblWarning.Text = "There is a problem in creating/accessing the Settings Data from the Team Publisher list under '" & SettingsURL & "'"
+                TeamPublisherHelper.mVariables.objMySettings.SharePointSettingsSiteURL = strStoredSettingsURL
                 SaveGlobalSettings = False
             End If
         Else
@@ -105,10 +107,13 @@ VBRig_ErrorHandler:
                 If My.Computer.FileSystem.FileExists(MySettingsFile) = True Then
                     My.Computer.FileSystem.DeleteFile(MySettingsFile)
                 End If
-                ' Writes the file only if the earlier delete raised no error; otherwise nothing is
-                ' written and no message is shown.
+                ' Writes the file only if the earlier delete raised no error; a failed delete or
+                ' write is reported.
                 If Err.Number = 0 Then
                     My.Computer.FileSystem.WriteAllText(MySettingsFile, SettingsURL, False)
+                End If
+                If Err.Number <> 0 Then
+                    subGlobalErrorHandler(Err.Description, Err.Number, Erl, "SettingsData.cmdExportURLToFile_Click")
                 End If
             End If
         End If

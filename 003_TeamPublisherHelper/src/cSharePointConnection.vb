@@ -35,8 +35,8 @@ Public Class cSharePointConnection
         ServerPath = LCase(ServerPath)
 
         'Check for illegal propotocol
-        If Len(ServerPath) < 8 Then
-            'If length of url is less than 8 return
+        If Len(ServerPath) < 2 Then
+            'If the url is only the "/" added above, return
             Exit Sub
         End If
 
@@ -301,6 +301,7 @@ ErrorHandler:
         If Err.Number <> 0 Then
             Err.Clear()
             ConnectWebs = False
+            Exit Function
         End If
 
         On Error GoTo ErrorHandler

@@ -474,8 +474,9 @@ End Function
                 Else
                     'Setting list is there but the setting item is not there
                     'Seems like admin deleted the data like 'team rule/names
-                    If Not objSettingsDataSharePoint.AddSettingItem() Then
+                    If objSettingsDataSharePoint.AddSettingItem() Then
                         boolSettingsItemIDCreated = True
+                    Else
                         boolListExists = False
                     End If
                 End If

@@ -7,6 +7,8 @@ Public Class fChooseSharePointList
     Public blnSelectSettingsList As Boolean = False
     Public blnManagerMode As Boolean = False
     Public blnLoadSavedListSettings As Boolean = True
+    ' True while a tick of tmrRetrieve runs the retrieval, whose DoEvents lets further ticks in.
+    Private blnRetrieving As Boolean = False
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         SelectedListName = ""
@@ -236,7 +238,7 @@ PROC_ERR:
 
                                             strSiteURL = GetSiteURLAndListName(objList.sURL)
 
-                                            If LCase(Trim(txtSiteURL.Text)) = LCase(fncClearEndSlash(strSiteURL)) Then
+                                            If LCase(fncClearEndSlash(Trim(txtSiteURL.Text))) = LCase(fncClearEndSlash(strSiteURL)) Then
                                                 If LCase(objList.sName) = LCase(strListName) Then
                                                     tvSites.SelectedNode = objListNode
                                                     ' Setting SelectedNode raises AfterSelect, not
@@ -273,7 +275,8 @@ PROC_ERR:
         End If
         objWebNamesAndURLs = Nothing
 
-        lblWarning.Visible = False
+        ' A warning set above stays in view; the wait messages were cleared on success.
+        lblWarning.Visible = (lblWarning.Text <> "")
 
         If (Not objListNameGUIDs Is Nothing) Then
             objListNameGUIDs.Clear()
@@ -500,11 +503,16 @@ PROC_ERR:
         On Error GoTo PROC_ERR
 
 
+        ' A request made while a retrieval runs keeps the timer going, so it runs once that one
+        ' has ended.
+        If blnRetrieving Then Exit Sub
+
         ' The tick stops the timer first so each request runs the retrieval once. Enabling an
         ' already running timer does not queue another tick.
         tmrRetrieve.Stop()
         tmrRetrieve.Enabled = False
 
+        blnRetrieving = True
         RetreiveSharePointList()
 
         lblWait.Visible = False
@@ -512,6 +520,7 @@ PROC_ERR:
 
 
 PROC_EXIT:
+        blnRetrieving = False
         Exit Sub
 
 

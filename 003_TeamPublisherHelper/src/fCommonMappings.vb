@@ -773,7 +773,10 @@ SubErrHandler:
 
             ' With no saved configuration for this list, the mapping stays empty and column 4
             ' stays blank.
-            ConfigureListSetting.Mappings = New cMappings
+            ' A new setting, so the stored one of the list shown before stays as it was; the type
+            ' chosen on the form carries over.
+            ConfigureListSetting = New cConfiguredList With {.strFormType = ConfigureListSetting.strFormType, .strMailPostType = ConfigureListSetting.strMailPostType,
+                                                             .strMessageClass = ConfigureListSetting.strMessageClass, .Mappings = New cMappings}
             Dim SelectedKey As String
             SelectedKey = GetKeyName(tCaseListSiteURL, tCaseListName)
             If CommonConfiguredLists.DicList.ContainsKey(SelectedKey) Then
@@ -856,7 +859,10 @@ ErrHandler:
                     showProgressDialog()
 
 
-                    ConfigureListSetting.Mappings = New cMappings
+                    ' A new setting, so the stored one of the list shown before stays as it was; the type
+                    ' chosen on the form carries over.
+                    ConfigureListSetting = New cConfiguredList With {.strFormType = ConfigureListSetting.strFormType, .strMailPostType = ConfigureListSetting.strMailPostType,
+                                                                     .strMessageClass = ConfigureListSetting.strMessageClass, .Mappings = New cMappings}
 
                     Dim SelectedKey As String
                     SelectedKey = GetKeyName(tCaseListSiteURL, tCaseListName)

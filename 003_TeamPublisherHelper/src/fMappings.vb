@@ -830,7 +830,10 @@ L0:
 
                     ' Mappings are cleared first and then replaced by the stored configuration for
                     ' this folder and list, if one exists.
-                    ConfigureListSetting.Mappings = New cMappings
+                    ' A new setting, so the stored one of the list shown before stays as it was; the type
+                    ' chosen on the form carries over.
+                    ConfigureListSetting = New cConfiguredList With {.strFormType = ConfigureListSetting.strFormType, .strMailPostType = ConfigureListSetting.strMailPostType,
+                                                                     .strMessageClass = ConfigureListSetting.strMessageClass, .Mappings = New cMappings}
 
                     Dim strSelectedkey As String = GetKeyNameFolder(objFolder.EntryID, tCaseListSiteURL, tCaseListName)
 
@@ -1133,7 +1136,10 @@ L0:
                 If LCase(strPreviousSharePointListURL) <> LCase(txtSharePointListURL.Text) Then
                     Call showProgressDialog()
 
-                    ConfigureListSetting.Mappings = New cMappings
+                    ' A new setting, so the stored one of the list shown before stays as it was; the type
+                    ' chosen on the form carries over.
+                    ConfigureListSetting = New cConfiguredList With {.strFormType = ConfigureListSetting.strFormType, .strMailPostType = ConfigureListSetting.strMailPostType,
+                                                                     .strMessageClass = ConfigureListSetting.strMessageClass, .Mappings = New cMappings}
 
                     Dim strSelectedkey As String = GetKeyNameFolder(objFolder.EntryID, tCaseListSiteURL, tCaseListName)
 
@@ -1833,6 +1839,8 @@ L0:
 L1:
 
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "MappingForm.CopyFromFolderPool")
+        ' The form is shown again and the progress dialog ended, as after a copy.
+        Resume L0
     End Sub
 
     ''' <summary>
@@ -1894,6 +1902,7 @@ L1:
             End If
         End If
 
+L1:
         ' For mono's modal handling, as in CopyFromFolderPool.
         Me.Enabled = True
         Me.Visible = True
@@ -1903,6 +1912,8 @@ L1:
         Exit Sub
 L0:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "MappingForm.CopyFromCommonPool")
+        ' The form is shown again and the progress dialog ended, as after a copy.
+        Resume L1
     End Sub
 
     Private Sub cmdCopyListAndMappingFromCommon_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCopyListAndMappingFromCommon.Click

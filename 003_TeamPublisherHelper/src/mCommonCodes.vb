@@ -43,9 +43,9 @@ L0:
 
         ' The whole URL, path included, is lower-cased.
         strURL = LCase(strURL)
-        ' The length is checked after the slash is added. For example, "a.b" becomes "a.b/" (4
-        ' characters) and gives Nothing, without any scheme being added.
-        If Len(strURL) < 8 Then
+        ' The length is checked after the slash is added, so only an empty URL ("/") gives
+        ' Nothing; a short server name such as "a.b" becomes "http://a.b/".
+        If Len(strURL) < 2 Then
             Return Nothing
         End If
 
@@ -362,6 +362,7 @@ L0:
         Exit Function
 L0:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "App.SyncTeamSettingsFromSharePointList")
+        EndProgressDialog()
     End Function
 
     Public Sub showProgressDialog()

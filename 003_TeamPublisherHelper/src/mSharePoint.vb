@@ -152,7 +152,7 @@ L0:
 
             strReturnValue = strReturnValue & "<CHOICES>"
             For Each strChoice In VarList
-                strReturnValue = strReturnValue & "<CHOICE>" & strChoice & "</CHOICE>"
+                strReturnValue = strReturnValue & "<CHOICE>" & System.Security.SecurityElement.Escape(strChoice) & "</CHOICE>"
             Next
             strReturnValue = strReturnValue & "</CHOICES>"
         End If

@@ -87,8 +87,8 @@ Public Class UserProperty
 End Class
 
 ''' <summary>
-''' Enumeration runs over the attachments as they were when it began, so they may be deleted in a
-''' For Each.
+''' As in Outlook, Item is 1-based and enumeration walks the live collection by index, so a delete
+''' inside a For Each moves the next attachment into the place just read.
 ''' </summary>
 Public Class Attachments
     Implements IEnumerable
@@ -104,8 +104,18 @@ Public Class Attachments
         End Get
     End Property
 
-    Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-        Return New List(Of Attachment)(objItem.lstAttachments).GetEnumerator()
+    Default Public ReadOnly Property Item(ByVal Index As Object) As Attachment
+        Get
+            Return objItem.lstAttachments(Index - 1)
+        End Get
+    End Property
+
+    Public Iterator Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+        Dim intIndex As Integer = 1
+        Do While intIndex <= Count
+            Yield Item(intIndex)
+            intIndex += 1
+        Loop
     End Function
 End Class
 

@@ -15,6 +15,8 @@ Public Class MappingFlowTests
     Private strBaseURL As String = fncStartServer(objServer)
     Private strOldAppCode As String = APP_CODE
     Private objCloser As New cDialogCloser
+    Private strMailbox As String = IO.Path.Combine(IO.Path.GetTempPath(), "tps-map-" & Guid.NewGuid().ToString("N") & ".xml")
+    Private strOldMailbox As String = Environment.GetEnvironmentVariable("TPS_OUTLOOK_MAILBOX")
 
     Public Sub New()
         APP_CODE = "TPSTestMap"
@@ -32,6 +34,10 @@ Public Class MappingFlowTests
         DefaultFolderMode = 0
         objTeamSettings = Nothing
         objMySettings = Nothing
+        oua = Nothing
+        ounCurrNameSpace = Nothing
+        Environment.SetEnvironmentVariable("TPS_OUTLOOK_MAILBOX", strOldMailbox)
+        IO.File.Delete(strMailbox)
     End Sub
 
     ''' <summary>
@@ -128,6 +134,75 @@ Public Class MappingFlowTests
         subReadAgain()
         Assert.Empty(objTeamSettings.objConfiguredListsTask.DicList)
         Assert.True(objTeamSettings.objConfiguredListsMail.DicList.ContainsKey(strKey))
+    End Sub
+
+    ''' <summary>
+    ''' Choosing in the common mapping dialog another list, one without saved mappings, leaves the
+    ''' saved mappings of the list shown before as they were.
+    ''' </summary>
+    <Fact>
+    Public Sub CommonMapping_AnotherListChosenLeavesTheSavedOneAlone()
+        For Each strList As String In {"Cases", "Tasks"}
+            Assert.True(New cSharePointConnection With {.ServerPath = strBaseURL & "/sites/team", .ListName = strList}.AddList(""))
+        Next
+        DefaultFolderMode = enDefaultFolderMode.MailFolder
+        CommonConfiguredLists = objTeamSettings.objConfiguredListsMail
+        objSelectedConfigureList = fncList("", "", "Subject;Title")
+        subAdd(CommonConfiguredLists, objSelectedConfigureList)
+        Dim fCommon As New fCommonMappings With {.ConfigureListSetting = objSelectedConfigureList}
+        Dim txtListURL As Control = fCommon.Controls.Find("txtSharePointListURL", True).Single()
+        txtListURL.Text = strBaseURL & "/sites/team/Lists/Cases"
+        fCommon.Show()
+        objCloser.Answer = Function(objForm As Form)
+                               Dim fChoose As fChooseSharePointList = TryCast(objForm, fChooseSharePointList)
+                               If fChoose Is Nothing Then Return False
+                               fChoose.SelectedSiteURL = strBaseURL & "/sites/team"
+                               fChoose.SelectedListName = "Tasks"
+                               fChoose.Hide()
+                               Return True
+                           End Function
+
+        Assert.True(fCommon.SelectSiteList())
+
+        Assert.EndsWith("/Lists/Tasks", txtListURL.Text)
+        Assert.Equal("Title", CommonConfiguredLists.DicList(GetKeyName(strBaseURL & "/sites/team", "Cases")).Mappings.GetSharePointField("Subject"))
+        fCommon.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' A copy from the common pool or from another folder that fails after the mapping dialog was
+    ''' hidden (here: a mapping gone from the pool) is reported, and the dialog comes back.
+    ''' </summary>
+    <Fact>
+    Public Sub CopyMapping_ThatFailsShowsTheMappingDialogAgain()
+        IO.File.WriteAllText(strMailbox, "<mailbox user='T'><store id='S1' name='Mailbox'><folder id='F1' name='Inbox' default='olFolderInbox'/>" &
+                             "<folder id='F2' name='Cases'/></store></mailbox>")
+        Environment.SetEnvironmentVariable("TPS_OUTLOOK_MAILBOX", strMailbox)
+        subGetRootCurrent(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderCalendar)
+        DefaultFolderMode = enDefaultFolderMode.MailFolder
+        Dim fMapping As New fMappings With {.ConfigureListSetting = New cConfiguredList With {.strFormType = "0"}}
+        GetType(fMappings).GetField("objFolder", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(fMapping, ounCurrNameSpace.GetFolderFromID("F1", "S1"))
+        fMapping.Show()
+        objCloser.Answer = Function(objForm As Form)
+                               If TypeOf objForm Is fChooseMapping Then
+                                   SelectedKey = GetKeyName(strBaseURL & "/sites/team", "Gone")
+                                   objForm.Hide()
+                               ElseIf objForm.Text = "Select Folder" Then
+                                   Dim tvwFolders As TreeView = objForm.Controls.OfType(Of TreeView).Single()
+                                   tvwFolders.SelectedNode = tvwFolders.Nodes(0).Nodes(1)
+                                   objForm.DialogResult = DialogResult.OK
+                               Else
+                                   Return False
+                               End If
+                               Return True
+                           End Function
+
+        For Each strCopy As String In {"CopyFromCommonPool", "CopyFromFolderPool"}
+            GetType(fMappings).GetMethod(strCopy, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fMapping, {False})
+            Assert.True(fMapping.Visible, strCopy)
+        Next
+        Assert.Equal(2, objCloser.Closed.Where(Function(strClosed) strClosed.StartsWith("Error Report")).Count)
+        fMapping.Dispose()
     End Sub
 
     ''' <summary>

@@ -119,6 +119,10 @@ Public Class PublishTests
 
     <Fact>
     Public Sub Create_PublishesMappedValuesAttachmentsAndTheImageAtItsURL()
+        ' M1 gets a second attachment without content id; both leave Outlook once published.
+        File.WriteAllText(strMailbox, Replace(MAILBOX, "<attachment file='notes.txt'/>", "<attachment file='notes.txt'/><attachment file='logo.png'/>"))
+        subOpenMailbox()
+        objClientSettings.intRemoveAttachmentsFromOutlook = 1
         mMain.CreateUpdateItemToSharePoint("S1", "M1")
         mMain.CreateUpdateItemToSharePoint("S1", "M2")
 
@@ -140,6 +144,8 @@ Public Class PublishTests
         Assert.Equal(1, objItem.FlagStatus)
         Assert.StartsWith("<div align=""right"">", objItem.HTMLBody)
         Assert.Contains("/Lists/Issues/DispForm.aspx?ID=2""", objItem.HTMLBody)
+        Assert.Equal(1, objItem.Attachments.Count)
+        Assert.Equal(0, fncItem("M1").Attachments.Count)
     End Sub
 
     <Fact>

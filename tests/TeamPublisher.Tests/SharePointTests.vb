@@ -1,3 +1,5 @@
+Imports System.Linq
+Imports System.Reflection
 Imports System.Xml
 Imports TeamPublisherHelper
 
@@ -79,7 +81,62 @@ Public Class SharePointTests
         Assert.True(objConnection.AddList(""))
 
         Assert.True(objConnection.AddSingleField("Case Status", "Choice"))
-        Assert.True(objConnection.PopulateListValuesToChoiceField("Case_x0020_Status", "Case Status", New String() {"Open", "Closed"}))
-        Assert.Equal(2, fncStoredList("Cases").SelectNodes("Fields/Field[@Name='Case_x0020_Status']/CHOICES/CHOICE").Count)
+        Using objCloser As New cDialogCloser
+            Assert.True(objConnection.PopulateListValuesToChoiceField("Case_x0020_Status", "Case Status", New String() {"Open", "R&D <new>"}))
+        End Using
+        Dim objChoices As XmlNodeList = fncStoredList("Cases").SelectNodes("Fields/Field[@Name='Case_x0020_Status']/CHOICES/CHOICE")
+        Assert.Equal(2, objChoices.Count)
+        Assert.Equal("R&D <new>", objChoices(1).InnerText)
+    End Sub
+
+    <Fact>
+    Public Sub ShortServerName_GetsTheHttpScheme()
+        Dim objConnection As cSharePointConnection = fncConnection("", "")
+        objConnection.ServerPath = "intra"
+
+        GetType(cSharePointConnection).GetMethod("SetValidServerURL", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(objConnection, Nothing)
+
+        Assert.Equal("http://intra/", objConnection.ServerPath)
+    End Sub
+End Class
+
+''' <summary>
+''' The SharePoint list chooser in settings mode, shown (not modal) over the SharePoint stand-in,
+''' under a test application code whose registry key is removed afterwards.
+''' </summary>
+Public Class ChooseListTests
+    Implements IDisposable
+
+    Private objServer As New SharePointStandIn.cSharePointServer
+    Private strBaseURL As String = fncStartServer(objServer)
+    Private objCloser As New cDialogCloser
+    Private strOldAppCode As String = APP_CODE
+    Private fChoose As New fChooseSharePointList With {.blnSelectSettingsList = True}
+
+    Public Sub New()
+        APP_CODE = "TPSTestChoose"
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        fChoose.Dispose()
+        objCloser.Dispose()
+        objServer.Stop()
+        mSharePoint.Cancelled = False
+        mRegistry.DeleteKey(Microsoft.Win32.RegistryHive.CurrentUser, "Software\PeldeNor\TPSTestChoose")
+        APP_CODE = strOldAppCode
+    End Sub
+
+    Private Function fncControl(ByVal strName As String) As Control
+        Return fChoose.Controls.Find(strName, True).Single()
+    End Function
+
+    <Fact>
+    Public Sub SiteThatCannotBeReached_KeepsItsWarningInView()
+        fChoose.SelectedSiteURL = strBaseURL & "/sites/none"
+
+        fChoose.Show()
+
+        Assert.Equal("Invalid site or credential! Please try again!", fncControl("lblWarning").Text)
+        Assert.True(fncControl("lblWarning").Visible)
     End Sub
 End Class

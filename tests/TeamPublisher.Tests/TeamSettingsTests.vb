@@ -81,6 +81,28 @@ Public Class TeamSettingsTests
 
         Assert.True(objSite.fncReadAgain())
         Assert.Equal(strMarked, objSite.fncItem().GetAttribute("ows_strTPS0"))
+
+        ' At the next start the item deleted from the list is added again with the initial values.
+        objSite.fncItem().ParentNode.RemoveChild(objSite.fncItem())
+        objTeamSettings = New cTeamSettings
+        Assert.True(objTeamSettings.SetupSettingsDataList())
+        Assert.Equal("TeamPublisherSettingsItem", objSite.fncItem().GetAttribute("ows_Title"))
+        Assert.Equal(-1, objTeamSettings.intRetainAttachmentsInSharePoint)
+    End Sub
+
+    ''' <summary>
+    ''' The Admin's Save of a site where the settings list cannot be made keeps the stored site, so
+    ''' the next Save tries the new one again.
+    ''' </summary>
+    <Fact>
+    Public Sub AdminSave_OfASiteWithoutTheListKeepsTheStoredSite()
+        Dim ucSettings As New TeamPublisherAdmin.ucSettingsData
+        GetType(TeamPublisherAdmin.ucSettingsData).GetField("SettingsURL", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(ucSettings, objSite.strSiteURL & "/none")
+
+        Assert.False(ucSettings.SaveGlobalSettings())
+        Assert.False(ucSettings.SaveGlobalSettings())
+        Assert.Equal(objSite.strSiteURL, objMySettings.SharePointSettingsSiteURL)
+        ucSettings.Dispose()
     End Sub
 
     <Fact>

@@ -13,6 +13,10 @@ Public Class cDialogCloser
     ''' One entry for each dialog closed: its title, then the texts of its controls.
     ''' </summary>
     Public Closed As New List(Of String)
+    ''' <summary>
+    ''' Asked first for each modal dialog; True when it answered the dialog itself, which is then not closed.
+    ''' </summary>
+    Public Answer As Func(Of Form, Boolean) = Function(objForm) False
 
     Public Sub New()
         objTimer.Start()
@@ -20,7 +24,7 @@ Public Class cDialogCloser
 
     Private Sub objTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles objTimer.Tick
         For Each objForm As Form In Application.OpenForms.Cast(Of Form).ToArray()
-            If objForm.Modal Then
+            If objForm.Modal AndAlso Not Answer(objForm) Then
                 Closed.Add(objForm.Text & ": " & fncTexts(objForm))
                 objForm.Close()
             End If
