@@ -828,10 +828,9 @@ L0:
                 If LCase(strPreviousSharePointListURL) <> LCase(txtSharePointListURL.Text) Then
                     Call showProgressDialog()
 
-                    ' Mappings are cleared first and then replaced by the stored configuration for
-                    ' this folder and list, if one exists.
-                    ' A new setting, so the stored one of the list shown before stays as it was; the type
-                    ' chosen on the form carries over.
+                    ' The setting starts anew, with the type chosen on the form and no mappings, so the
+                    ' stored one of the list shown before stays as it was; it is then replaced by the
+                    ' stored configuration for this folder and list, if one exists.
                     ConfigureListSetting = New cConfiguredList With {.strFormType = ConfigureListSetting.strFormType, .strMailPostType = ConfigureListSetting.strMailPostType,
                                                                      .strMessageClass = ConfigureListSetting.strMessageClass, .Mappings = New cMappings}
 

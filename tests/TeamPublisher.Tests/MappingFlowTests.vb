@@ -15,8 +15,6 @@ Public Class MappingFlowTests
     Private strBaseURL As String = fncStartServer(objServer)
     Private strOldAppCode As String = APP_CODE
     Private objCloser As New cDialogCloser
-    Private strMailbox As String = IO.Path.Combine(IO.Path.GetTempPath(), "tps-map-" & Guid.NewGuid().ToString("N") & ".xml")
-    Private strOldMailbox As String = Environment.GetEnvironmentVariable("TPS_OUTLOOK_MAILBOX")
 
     Public Sub New()
         APP_CODE = "TPSTestMap"
@@ -34,10 +32,6 @@ Public Class MappingFlowTests
         DefaultFolderMode = 0
         objTeamSettings = Nothing
         objMySettings = Nothing
-        oua = Nothing
-        ounCurrNameSpace = Nothing
-        Environment.SetEnvironmentVariable("TPS_OUTLOOK_MAILBOX", strOldMailbox)
-        IO.File.Delete(strMailbox)
     End Sub
 
     ''' <summary>
@@ -170,42 +164,6 @@ Public Class MappingFlowTests
     End Sub
 
     ''' <summary>
-    ''' A copy from the common pool or from another folder that fails after the mapping dialog was
-    ''' hidden (here: a mapping gone from the pool) is reported, and the dialog comes back.
-    ''' </summary>
-    <Fact>
-    Public Sub CopyMapping_ThatFailsShowsTheMappingDialogAgain()
-        IO.File.WriteAllText(strMailbox, "<mailbox user='T'><store id='S1' name='Mailbox'><folder id='F1' name='Inbox' default='olFolderInbox'/>" &
-                             "<folder id='F2' name='Cases'/></store></mailbox>")
-        Environment.SetEnvironmentVariable("TPS_OUTLOOK_MAILBOX", strMailbox)
-        subGetRootCurrent(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderCalendar)
-        DefaultFolderMode = enDefaultFolderMode.MailFolder
-        Dim fMapping As New fMappings With {.ConfigureListSetting = New cConfiguredList With {.strFormType = "0"}}
-        GetType(fMappings).GetField("objFolder", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(fMapping, ounCurrNameSpace.GetFolderFromID("F1", "S1"))
-        fMapping.Show()
-        objCloser.Answer = Function(objForm As Form)
-                               If TypeOf objForm Is fChooseMapping Then
-                                   SelectedKey = GetKeyName(strBaseURL & "/sites/team", "Gone")
-                                   objForm.Hide()
-                               ElseIf objForm.Text = "Select Folder" Then
-                                   Dim tvwFolders As TreeView = objForm.Controls.OfType(Of TreeView).Single()
-                                   tvwFolders.SelectedNode = tvwFolders.Nodes(0).Nodes(1)
-                                   objForm.DialogResult = DialogResult.OK
-                               Else
-                                   Return False
-                               End If
-                               Return True
-                           End Function
-
-        For Each strCopy As String In {"CopyFromCommonPool", "CopyFromFolderPool"}
-            GetType(fMappings).GetMethod(strCopy, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fMapping, {False})
-            Assert.True(fMapping.Visible, strCopy)
-        Next
-        Assert.Equal(2, objCloser.Closed.Where(Function(strClosed) strClosed.StartsWith("Error Report")).Count)
-        fMapping.Dispose()
-    End Sub
-
-    ''' <summary>
     ''' "Copy from another folder" offers the lists that folder has in the team settings (strTPS6).
     ''' </summary>
     <Fact>
@@ -223,29 +181,40 @@ Public Class MappingFlowTests
 End Class
 
 ''' <summary>
-''' The Outlook fields fMappings offers for a folder's first item, from the Outlook stand-in.
+''' fMappings over a mailbox of the Outlook stand-in: the Outlook fields it offers for a folder's first
+''' item, and its copy commands.
 ''' </summary>
 Public Class FolderFieldsTests
     Implements IDisposable
 
     Private strMailbox As String = IO.Path.Combine(IO.Path.GetTempPath(), "tps-fields-" & Guid.NewGuid().ToString("N") & ".xml")
     Private strOldMailbox As String = Environment.GetEnvironmentVariable("TPS_OUTLOOK_MAILBOX")
+    Private objCloser As New cDialogCloser
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        objCloser.Dispose()
         oua = Nothing
         ounCurrNameSpace = Nothing
+        objTeamSettings = Nothing
+        DefaultFolderMode = 0
         Environment.SetEnvironmentVariable("TPS_OUTLOOK_MAILBOX", strOldMailbox)
         IO.File.Delete(strMailbox)
     End Sub
 
-    <Fact>
-    Public Sub FirstItem_OffersTextFieldsSuchAsSubject()
-        IO.File.WriteAllText(strMailbox, "<mailbox user='T'><store id='S1' name='Mailbox'><folder id='F1' name='Inbox' default='olFolderInbox'>" &
-                             "<item id='M1'><Subject>Report</Subject></item></folder></store></mailbox>")
+    ''' <summary>
+    ''' Opens the mailbox of the store S1 with these folders.
+    ''' </summary>
+    Private Sub subOpenMailbox(ByVal strFolders As String)
+        IO.File.WriteAllText(strMailbox, "<mailbox user='T'><store id='S1' name='Mailbox'>" & strFolders & "</store></mailbox>")
         Environment.SetEnvironmentVariable("TPS_OUTLOOK_MAILBOX", strMailbox)
         oua = Nothing
         ounCurrNameSpace = Nothing
         subGetRootCurrent(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderCalendar)
+    End Sub
+
+    <Fact>
+    Public Sub FirstItem_OffersTextFieldsSuchAsSubject()
+        subOpenMailbox("<folder id='F1' name='Inbox' default='olFolderInbox'><item id='M1'><Subject>Report</Subject></item></folder>")
         LoadSupportFields()
         Dim fMapping As New fMappings With {.ConfigureListSetting = New cConfiguredList With {.strFormType = "0"}}
         GetType(fMappings).GetField("objFolder", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(fMapping, ounCurrNameSpace.GetFolderFromID("F1", "S1"))
@@ -261,6 +230,40 @@ Public Class FolderFieldsTests
         Next
         Assert.Contains("Subject", lstFields)
         Assert.Contains("CreationTime", lstFields)
+        fMapping.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' A copy from the common pool or from another folder that fails after the mapping dialog was
+    ''' hidden (here: a mapping gone from the pool) is reported, and the dialog comes back.
+    ''' </summary>
+    <Fact>
+    Public Sub CopyMapping_ThatFailsShowsTheMappingDialogAgain()
+        subOpenMailbox("<folder id='F1' name='Inbox' default='olFolderInbox'/><folder id='F2' name='Cases'/>")
+        objTeamSettings = New cTeamSettings
+        DefaultFolderMode = enDefaultFolderMode.MailFolder
+        Dim fMapping As New fMappings With {.ConfigureListSetting = New cConfiguredList With {.strFormType = "0"}}
+        GetType(fMappings).GetField("objFolder", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(fMapping, ounCurrNameSpace.GetFolderFromID("F1", "S1"))
+        fMapping.Show()
+        objCloser.Answer = Function(objForm As Form)
+                               If TypeOf objForm Is fChooseMapping Then
+                                   SelectedKey = GetKeyName("http://server/sites/team", "Gone")
+                                   objForm.Hide()
+                               ElseIf objForm.Text = "Select Folder" Then
+                                   Dim tvwFolders As TreeView = objForm.Controls.OfType(Of TreeView).Single()
+                                   tvwFolders.SelectedNode = tvwFolders.Nodes(0).Nodes(1)
+                                   objForm.DialogResult = DialogResult.OK
+                               Else
+                                   Return False
+                               End If
+                               Return True
+                           End Function
+
+        For Each strCopy As String In {"CopyFromCommonPool", "CopyFromFolderPool"}
+            GetType(fMappings).GetMethod(strCopy, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fMapping, {False})
+            Assert.True(fMapping.Visible, strCopy)
+        Next
+        Assert.Equal(2, objCloser.Closed.Where(Function(strClosed) strClosed.StartsWith("Error Report")).Count)
         fMapping.Dispose()
     End Sub
 End Class
