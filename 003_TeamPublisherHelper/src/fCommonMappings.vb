@@ -771,10 +771,9 @@ SubErrHandler:
                 ConfigureListSetting = New cConfiguredList
             End If
 
-            ' With no saved configuration for this list, the mapping stays empty and column 4
-            ' stays blank.
-            ' A new setting, so the stored one of the list shown before stays as it was; the type
-            ' chosen on the form carries over.
+            ' The setting starts anew, with the type chosen on the form and no mappings, so the
+            ' stored one of the list shown before stays as it was. With no saved configuration for
+            ' this list, the mapping stays empty and column 4 stays blank.
             ConfigureListSetting = New cConfiguredList With {.strFormType = ConfigureListSetting.strFormType, .strMailPostType = ConfigureListSetting.strMailPostType,
                                                              .strMessageClass = ConfigureListSetting.strMessageClass, .Mappings = New cMappings}
             Dim SelectedKey As String
