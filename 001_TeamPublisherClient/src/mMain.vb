@@ -13,11 +13,9 @@ Module mMain
 
     Dim strCmds As String = ""
     Dim aryCmds As Object
-    Dim aryRow As String
-    Dim blnMainError As Boolean = False
+    Dim strBodyRow As String = ""
     Dim strBody As String = ""
     Dim aryBody As Object
-    Dim strBodyRow As String = ""
 
     Dim objActionMode As enActionMode
     Dim intConfiguredList As Integer = 0
@@ -68,20 +66,20 @@ Module mMain
         Else
           ' The fields are action mode, folder path, store ID, entry ID, body, selected key and
           ' the configured-list flag, then an optional SharePoint ID and an optional skip flag.
-          Dim objCMD As Object = Split(strCmds, "|")
-          objActionMode = objCMD(0)
-          strRootFolderPath = objCMD(1)
-          RootFolderStoreID = objCMD(2)
-          RootFolderEntryID = objCMD(3)
-          strBody = objCMD(4)
+          aryCmds = Split(strCmds, "|")
+          objActionMode = aryCmds(0)
+          strRootFolderPath = aryCmds(1)
+          RootFolderStoreID = aryCmds(2)
+          RootFolderEntryID = aryCmds(3)
+          strBody = aryCmds(4)
           aryBody = Split(strBody, vbCrLf)
-          SelectedKey = objCMD(5)
-          intConfiguredList = objCMD(6)
+          SelectedKey = aryCmds(5)
+          intConfiguredList = aryCmds(6)
           ' Fields 7 and 8 may be missing. When they are, the ID stays "" and the skip flag stays
           ' 0.
           On Error Resume Next
-          strResponseSharePointID = objCMD(7)
-          intSkipProcessedItem = objCMD(8)
+          strResponseSharePointID = aryCmds(7)
+          intSkipProcessedItem = aryCmds(8)
           Err.Clear()
           On Error GoTo subError
 
@@ -113,10 +111,10 @@ Module mMain
 
           If objActionMode = enActionMode.efActionCreate Or objActionMode = enActionMode.efActionUpdate Then
 
-            For Each aryRow In aryBody
+            For Each strBodyRow In aryBody
               ' Blank lines, such as one from a trailing CrLf, are skipped.
-              If Not aryRow = "" Then
-                CreateUpdateItemToSharePoint(RootFolderStoreID, aryRow)
+              If Not strBodyRow = "" Then
+                CreateUpdateItemToSharePoint(RootFolderStoreID, strBodyRow)
               End If
             Next
 
@@ -135,8 +133,8 @@ Module mMain
 
                 ' The prefix and ID are joined as digits, so ID "42" sends 300042. A non-numeric
                 ' ID raises a conversion error that goes to subError.
-                Dim clngNeedRefresh As Long = CLng("3000" & strResponseSharePointID)
-                subSendMessage(clngNeedRefresh)
+                Dim lngNeedRefresh As Long = CLng("3000" & strResponseSharePointID)
+                subSendMessage(lngNeedRefresh)
               End If
             End If
 
@@ -145,9 +143,9 @@ Module mMain
 
             If objClientSettings.OpenPublishedItemInWebBrowser <> 0 Then
               'Open SharePoint URL
-              Dim strFileName As String = fncClearEndSlash(objSelectedConfigureList.ListSiteURL) & "/Lists/" & objSelectedConfigureList.ListName & "/AllItems.aspx"
+              Dim strListURL As String = fncClearEndSlash(objSelectedConfigureList.ListSiteURL) & "/Lists/" & objSelectedConfigureList.ListName & "/AllItems.aspx"
               On Error Resume Next
-              System.Diagnostics.Process.Start(strFileName)
+              System.Diagnostics.Process.Start(strListURL)
               Err.Clear()
             End If
 
@@ -180,7 +178,6 @@ subError:
 
     Dim ouiItem As Object
     Dim ounFolder As Outlook.MAPIFolder
-    Dim lngCntItem As Long
     Dim objProgressDlg As frmProgressDialog2
     Dim lngPbCounter As Long = 0
     Dim lngPbItems As Long
@@ -368,7 +365,7 @@ subError:
     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "CreateUpdateItemToSharePoint")
   End Function
 
-  Function IsToUpdatePublishedItemConfirmsToAppliedConfiguredList(ByVal objItem As Object, ByVal objConfiguredList As cConfiguredList) As Boolean
+  Function IsToUpdatePublishedItemConformsToAppliedConfiguredList(ByVal objItem As Object, ByVal objConfiguredList As cConfiguredList) As Boolean
     On Error GoTo subError
 
     Dim strSharePointItemID As String
@@ -386,7 +383,7 @@ subError:
     If Not strSharePointItemID = "" Then
       If (LCase(objConfiguredList.ListSiteURL) = LCase(strSharePointSiteURL)) And _
          (LCase(objConfiguredList.ListName) = LCase(strSharePointListName)) Then
-        IsToUpdatePublishedItemConfirmsToAppliedConfiguredList = True
+        IsToUpdatePublishedItemConformsToAppliedConfiguredList = True
       End If
     End If
 
@@ -401,7 +398,7 @@ subError:
     Dim blnCreateHTML As Boolean = False
     Dim objClientData As cData
     Dim strID As String = ""
-    Dim strHTML As String
+    Dim strNewID As String
     Dim blnUpdateItem As Boolean
     Dim lngNeedRefresh As Long
 
@@ -426,7 +423,7 @@ subError:
           ToSharePoint = False
           Exit Function
         Else
-          If Not IsToUpdatePublishedItemConfirmsToAppliedConfiguredList(ouiItem, objSelectedConfigureList) Then
+          If Not IsToUpdatePublishedItemConformsToAppliedConfiguredList(ouiItem, objSelectedConfigureList) Then
             'For normal publishing, the item which was publised will appear in each applied team
             'for this kind of publishing, if any item which is published to this team before but it is not published to the selected team
             'from this special publishing, then it should be shown in this special publishing too.
@@ -437,9 +434,9 @@ subError:
             ' goes through SaveResponseFlagToOutlookItem. An empty or unchanged result only
             ' refreshes the flag.
             blnUpdateItem = False
-            strHTML = objClientData.ToSharePoint("Update", strID, blnCreateHTML)
-            If strHTML <> "" And Not strHTML = strID Then
-              strID = strHTML
+            strNewID = objClientData.ToSharePoint("Update", strID, blnCreateHTML)
+            If strNewID <> "" And Not strNewID = strID Then
+              strID = strNewID
               blnUpdateItem = True
             End If
             GoTo Response
@@ -447,8 +444,8 @@ subError:
         End If
       End If
 
-      strHTML = objClientData.ToSharePoint("New", strID, blnCreateHTML)
-      If strHTML <> "" Then
+      strNewID = objClientData.ToSharePoint("New", strID, blnCreateHTML)
+      If strNewID <> "" Then
         blnUpdateItem = True
       End If
 
@@ -456,7 +453,7 @@ Response:
       On Error GoTo subError
       ' When both the old and the new result are empty, or the old one is "0" and the new one is
       ' empty, strID stays empty and the item is left untouched.
-      If strID = "0" Or strID = "" Then strID = strHTML
+      If strID = "0" Or strID = "" Then strID = strNewID
 
       If Not strID = "" Then
         If blnUpdateItem = True Then
@@ -489,9 +486,8 @@ subError:
   Private Function SaveResponseFlagToOutlookItem(ByRef objCaseItem As Object, ByVal strID As String, Optional ByVal blnOpenInBrowser As Boolean = False) As Boolean
     On Error GoTo subError
 
-    Dim strNewResponseName As String
-    Dim strSharePointURL As String
-    Dim strPublishedURL As String
+    Dim strExistingPublishedURL As String
+    Dim strFlagRequest As String
     Dim strPublishedIDDisplay As String
     Dim strSharePointSiteURL As String
     Dim strSharePointItemID As String
@@ -499,11 +495,11 @@ subError:
     Dim objNewItem As Object
     Dim blnReturn As Boolean = True
 
-    strNewResponseName = ""
+    strExistingPublishedURL = ""
     strPublishedIDDisplay = ""
     strSharePointSiteURL = GetFieldValueFromItem(objCaseItem, "SharePointSite", vbString)
     If Not strSharePointSiteURL = "" Then
-      strNewResponseName = GetPublishedURLFromOutlookItem(objCaseItem)
+      strExistingPublishedURL = GetPublishedURLFromOutlookItem(objCaseItem)
 
       strSharePointItemID = GetFieldValueFromItem(objCaseItem, "SharePointItemID", vbString)
 
@@ -514,16 +510,16 @@ subError:
 
     strMessageClass = objCaseItem.MessageClass
 
-    strSharePointURL = "Published Time: " & Format(Now, objClientSettings.strDateTimeFormat)
+    strFlagRequest = "Published Time: " & Format(Now, objClientSettings.strDateTimeFormat)
 
     subSetUserDefinedFieldValue(objCaseItem, "SharePointSite", objSelectedConfigureList.ListSiteURL, vbString, True, True)
     subSetUserDefinedFieldValue(objCaseItem, "SharePointList", objSelectedConfigureList.ListName, vbString, True, True)
     subSetUserDefinedFieldValue(objCaseItem, "SharePointItemID", strID, vbString, True, True)
 
-    GetCaseOutlookEmbedURL(strID, objCaseItem, strNewResponseName, strPublishedIDDisplay, blnOpenInBrowser)
+    GetCaseOutlookEmbedURL(strID, objCaseItem, strExistingPublishedURL, strPublishedIDDisplay, blnOpenInBrowser)
 
     If TypeOf objCaseItem Is Outlook.MailItem Then
-      objCaseItem.FlagRequest = strSharePointURL
+      objCaseItem.FlagRequest = strFlagRequest
       objCaseItem.FlagStatus = 1
     End If
 
@@ -564,8 +560,7 @@ subError:
 
     Dim ouiAttach As Object
     Dim objAttachments As Object
-    Dim objAttach As Object
-    Dim strDimention As String = ""
+    Dim strContentID As String = ""
     Dim intIndex As Integer
 
     If ouiSource Is Nothing Then
@@ -587,12 +582,12 @@ subError:
       For intIndex = objAttachments.Count To 1 Step -1
         ouiAttach = objAttachments.Item(intIndex)
 
-        strDimention = ""
+        strContentID = ""
 
         ' Attachments whose value for this field is blank are deleted, and the rest are kept.
-        strDimention = Trim(ouiAttach.Fields(&H3712001E))
+        strContentID = Trim(ouiAttach.Fields(&H3712001E))
 
-        If strDimention = "" Then
+        If strContentID = "" Then
           ouiAttach.Delete()
         End If
       Next
@@ -615,7 +610,6 @@ subError:
     Dim strNewSharePointURL As String
     Dim strFlagRequest As String
     Dim strSharePointURL As String
-    Dim strExistingURL As String
     Dim blnReturn As Boolean = True
 
     strFlagRequest = "Published Time: " & Format(Now, objClientSettings.strDateTimeFormat)
@@ -662,7 +656,7 @@ subError:
     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "UpdateResponseFlagToOutlookItem")
   End Function
 
-  Public Sub GetCaseOutlookEmbedURL(ByVal CaseID As String, ByRef objOutlookItem As Object, Optional ByVal strExistingItemSiteURL As String = "", Optional ByVal strExistingPublishedIDDislay As String = "", Optional ByVal blnOpenInBrowser As Boolean = False)
+  Public Sub GetCaseOutlookEmbedURL(ByVal CaseID As String, ByRef objOutlookItem As Object, Optional ByVal strExistingItemSiteURL As String = "", Optional ByVal strExistingPublishedIDDisplay As String = "", Optional ByVal blnOpenInBrowser As Boolean = False)
     On Error GoTo subError
 
     Dim blnNeedInsert As Boolean
@@ -707,8 +701,8 @@ subError:
             Else
               strBodyText = Replace(strBodyText, strExistingItemSiteURL, strPublishedURL)
 
-              If Not strExistingPublishedIDDislay = "" Then
-                strBodyText = Replace(strBodyText, strExistingPublishedIDDislay, GetEmbeddedURL_ID(CaseID))
+              If Not strExistingPublishedIDDisplay = "" Then
+                strBodyText = Replace(strBodyText, strExistingPublishedIDDisplay, GetEmbeddedURL_ID(CaseID))
 
               End If
 
@@ -815,9 +809,9 @@ subError:
 
     If blnHTML Then
 
-      Dim strBody As String = "&nbsp;&nbsp;&nbsp;<a href=""" & strPublishedURL & """><b><font size=""1"" face=""Tahoma"">SharePoint URL #" & strID & "</font></b></a>"
+      Dim strLink As String = "&nbsp;&nbsp;&nbsp;<a href=""" & strPublishedURL & """><b><font size=""1"" face=""Tahoma"">SharePoint URL #" & strID & "</font></b></a>"
 
-      strEmbedURL = "<div align=""right""><table border=""0"" width=""100%"" cellspacing=""1"" cellpadding=""0""><tr><td align=""right"">" & strBody & "</td></tr></table></div>"
+      strEmbedURL = "<div align=""right""><table border=""0"" width=""100%"" cellspacing=""1"" cellpadding=""0""><tr><td align=""right"">" & strLink & "</td></tr></table></div>"
     Else
       strEmbedURL = "SharePoint URL: " & strPublishedURL
     End If
@@ -832,7 +826,7 @@ subError:
   Public Function GetPublishedURLFromOutlookItem(ByVal ObjItem As Object) As String
     On Error GoTo subError
 
-    Dim strConfiguredKey As String = ""
+    Dim strPublishedURL As String = ""
     Dim strItemID As String
     Dim strSharePointSiteURL As String
     Dim strSharePointListName As String
@@ -843,10 +837,10 @@ subError:
 
     ' This is empty when there is no item ID, even if the site is set.
     If Not strItemID = "" Then
-      strConfiguredKey = fncClearEndSlash(strSharePointSiteURL) & "/Lists/" & strSharePointListName & "/DispForm.aspx?ID=" & strItemID
+      strPublishedURL = fncClearEndSlash(strSharePointSiteURL) & "/Lists/" & strSharePointListName & "/DispForm.aspx?ID=" & strItemID
     End If
 
-    GetPublishedURLFromOutlookItem = strConfiguredKey
+    GetPublishedURLFromOutlookItem = strPublishedURL
 
     Exit Function
 subError:

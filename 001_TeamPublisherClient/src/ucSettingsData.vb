@@ -17,18 +17,18 @@ Public Class ucSettingsData
         ' Lets the chooser dialog show above the parent form; TopMost is set back after it closes.
         Me.ParentForm.TopMost = False
 
-        Dim ChooseSharePointList As New TeamPublisherHelper.fChooseSharePointList
-        ChooseSharePointList.blnSelectSettingsList = True
-        ChooseSharePointList.SelectedListName = "TeamPublisherSettings"
-        ChooseSharePointList.SelectedSiteURL = SettingsURL
-        ChooseSharePointList.ShowDialog()
+        Dim frmChooseSharePointList As New TeamPublisherHelper.fChooseSharePointList
+        frmChooseSharePointList.blnSelectSettingsList = True
+        frmChooseSharePointList.SelectedListName = "TeamPublisherSettings"
+        frmChooseSharePointList.SelectedSiteURL = SettingsURL
+        frmChooseSharePointList.ShowDialog()
 
         Dim strChosenSharePointSiteURL As String = ""
         ' From here on, errors are skipped instead of going to errHandler, so a failure reading
         ' the chosen site leaves SettingsURL unchanged.
         On Error Resume Next
-        If Not ChooseSharePointList Is Nothing Then
-            strChosenSharePointSiteURL = fncClearEndSlash(ChooseSharePointList.SelectedSiteURL)
+        If Not frmChooseSharePointList Is Nothing Then
+            strChosenSharePointSiteURL = fncClearEndSlash(frmChooseSharePointList.SelectedSiteURL)
             ' An empty result, such as a cancelled dialog, keeps the current address.
             If strChosenSharePointSiteURL <> "" Then
                 SettingsURL = strChosenSharePointSiteURL
@@ -40,9 +40,9 @@ Public Class ucSettingsData
         End If
 
         On Error Resume Next
-        ChooseSharePointList.Close()
-        ChooseSharePointList.Dispose()
-        ChooseSharePointList = Nothing
+        frmChooseSharePointList.Close()
+        frmChooseSharePointList.Dispose()
+        frmChooseSharePointList = Nothing
         Err.Clear()
 
         Me.ParentForm.TopMost = True
@@ -115,16 +115,13 @@ errHandler:
 
     Private Sub cmdImportURLFromFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdImportURLFromFile.Click
         OpenFileDialog1.Filter = "Settings URL files (*.settingURL)|*.settingURL"
-        Dim ofd As DialogResult = OpenFileDialog1.ShowDialog()
-        If ofd = Windows.Forms.DialogResult.OK Then
+        If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Dim strFilePath As String = OpenFileDialog1.FileName
             If strFilePath <> "" Then
                 If My.Computer.FileSystem.FileExists(strFilePath) Then
-                    Dim strPath As String
-                    strPath = My.Computer.FileSystem.ReadAllText(strFilePath)
                     ' The file text, less the line break it may end with, is not checked until Test
                     ' or Save.
-                    SettingsURL = strPath.Trim()
+                    SettingsURL = My.Computer.FileSystem.ReadAllText(strFilePath).Trim()
                     DisplayFriendlySettingsURL()
                 End If
             End If
