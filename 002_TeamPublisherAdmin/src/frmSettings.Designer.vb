@@ -25,7 +25,7 @@ Partial Class frmSettings
         Me.Label1 = New System.Windows.Forms.Label
         Me.chkUploadAttachments = New System.Windows.Forms.CheckBox
         Me.chkRemoveAttachmentsFromOutlookItem = New System.Windows.Forms.CheckBox
-        Me.ckhUploadEmails = New System.Windows.Forms.CheckBox
+        Me.chkUploadEmails = New System.Windows.Forms.CheckBox
         Me.chkRetainEmbeddedImages = New System.Windows.Forms.CheckBox
         Me.Label2 = New System.Windows.Forms.Label
         Me.chkUpdateExistingSharePointItem = New System.Windows.Forms.CheckBox
@@ -67,15 +67,15 @@ Partial Class frmSettings
         Me.chkRemoveAttachmentsFromOutlookItem.Text = "Remove attachments from processed Outlook item"
         Me.chkRemoveAttachmentsFromOutlookItem.UseVisualStyleBackColor = True
         '
-        'ckhUploadEmails
+        'chkUploadEmails
         '
-        Me.ckhUploadEmails.AutoSize = True
-        Me.ckhUploadEmails.Location = New System.Drawing.Point(33, 85)
-        Me.ckhUploadEmails.Name = "ckhUploadEmails"
-        Me.ckhUploadEmails.Size = New System.Drawing.Size(235, 17)
-        Me.ckhUploadEmails.TabIndex = 3
-        Me.ckhUploadEmails.Text = "Upload Outlook item as MSG file attachment"
-        Me.ckhUploadEmails.UseVisualStyleBackColor = True
+        Me.chkUploadEmails.AutoSize = True
+        Me.chkUploadEmails.Location = New System.Drawing.Point(33, 85)
+        Me.chkUploadEmails.Name = "chkUploadEmails"
+        Me.chkUploadEmails.Size = New System.Drawing.Size(235, 17)
+        Me.chkUploadEmails.TabIndex = 3
+        Me.chkUploadEmails.Text = "Upload Outlook item as MSG file attachment"
+        Me.chkUploadEmails.UseVisualStyleBackColor = True
         '
         'chkRetainEmbeddedImages
         '
@@ -181,7 +181,7 @@ Partial Class frmSettings
         Me.Controls.Add(Me.chkUpdateExistingSharePointItem)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.chkRetainEmbeddedImages)
-        Me.Controls.Add(Me.ckhUploadEmails)
+        Me.Controls.Add(Me.chkUploadEmails)
         Me.Controls.Add(Me.chkRemoveAttachmentsFromOutlookItem)
         Me.Controls.Add(Me.chkUploadAttachments)
         Me.Controls.Add(Me.Label1)
@@ -199,7 +199,7 @@ Partial Class frmSettings
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents chkUploadAttachments As System.Windows.Forms.CheckBox
     Friend WithEvents chkRemoveAttachmentsFromOutlookItem As System.Windows.Forms.CheckBox
-    Friend WithEvents ckhUploadEmails As System.Windows.Forms.CheckBox
+    Friend WithEvents chkUploadEmails As System.Windows.Forms.CheckBox
     Friend WithEvents chkRetainEmbeddedImages As System.Windows.Forms.CheckBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents chkUpdateExistingSharePointItem As System.Windows.Forms.CheckBox

@@ -12,7 +12,7 @@ Public Class frmSettings
             chkUploadAttachments.Checked = .intRetainAttachmentsInSharePoint
             chkUpdateExistingSharePointItem.Checked = .intAllowUpdateToExistingSharePointItem
             chkRemoveAttachmentsFromOutlookItem.Checked = .intRemoveAttachmentsFromOutlook
-            ckhUploadEmails.Checked = .intUploadOutlookItemAsMSG
+            chkUploadEmails.Checked = .intUploadOutlookItemAsMSG
             chkRetainEmbeddedImages.Checked = .intRetainImagesInSharePoint
             chkEmbedCaseURL.Checked = .intEmbedSharePointURLToOutlook
             chkDeleteSharePointCase.Checked = .intDeleteSharePointItemWhenOutlookItemIsDeleted
@@ -42,7 +42,7 @@ LocalError:
             .intAllowUpdateToExistingSharePointItem = CInt(chkUpdateExistingSharePointItem.Checked)
             ' A disabled box keeps its Checked value, and that value is still stored.
             .intRemoveAttachmentsFromOutlook = CInt(chkRemoveAttachmentsFromOutlookItem.Checked)
-            .intUploadOutlookItemAsMSG = CInt(ckhUploadEmails.Checked)
+            .intUploadOutlookItemAsMSG = CInt(chkUploadEmails.Checked)
             .intRetainImagesInSharePoint = CInt(chkRetainEmbeddedImages.Checked)
             .intEmbedSharePointURLToOutlook = CInt(chkEmbedCaseURL.Checked)
             .intDeleteSharePointItemWhenOutlookItemIsDeleted = CInt(chkDeleteSharePointCase.Checked)

@@ -12,7 +12,7 @@ Module modErrorHandling
         fncAppVersion = Application.ProductVersion
     End Function
 
-    Public Sub subGlobalErrorHandler(ByVal strErrorDescription As String, ByVal intErrorNumber As Long, ByVal intErrorLine As Integer, ByVal strSubRoutine As String)
+    Public Sub subGlobalErrorHandler(ByVal strErrorDescription As String, ByVal lngErrorNumber As Long, ByVal intErrorLine As Integer, ByVal strSubRoutine As String)
         ' Read before On Error and Err.Clear reset the Err object of the error being reported.
         Dim strErrorSource As String = Err.Source
 
@@ -32,7 +32,7 @@ Module modErrorHandling
         strErrorMessage = strErrorMessage & "At Line: " & intErrorLine & vbNewLine
         strErrorMessage = strErrorMessage & "In Function: " & strSubRoutine & vbNewLine
         strErrorMessage = strErrorMessage & "Source: " & strErrorSource & vbNewLine
-        strErrorMessage = strErrorMessage & "Exception Number: " & intErrorNumber & vbNewLine
+        strErrorMessage = strErrorMessage & "Exception Number: " & lngErrorNumber & vbNewLine
         strErrorMessage = strErrorMessage & "Exception Description: " & strErrorDescription & vbNewLine
         strErrorMessage = strErrorMessage & "OS:" & My.Computer.Info.OSVersion & " (" & My.Computer.Info.OSPlatform & ")" & vbNewLine
         strErrorMessage = strErrorMessage & "Module Version: " & fncAppVersion() & vbNewLine & vbNewLine

@@ -16,7 +16,7 @@ Public Module modMain
         Dim bCancel As Boolean
         Dim iSection As Integer
 
-        Dim String1 As String = ""
+        Dim strCmds As String = ""
 
         Dim FirstTime As Boolean
 
@@ -26,8 +26,8 @@ Public Module modMain
         TeamPublisherHelper.mVariables.APP_CODE = "TPS"
 
         System.Windows.Forms.Application.EnableVisualStyles()
-        String1 = Command()
-        If String1 <> "" Then
+        strCmds = Command()
+        If strCmds <> "" Then
             Call TeamPublisherHelper.mOutlookCode.subGetRootCurrent(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderCalendar)
 
             'Read the settings
@@ -53,11 +53,11 @@ Public Module modMain
 
             ' Section 0 opens before the team settings are read, so it stays reachable even when
             ' ReadSettingsData does not return True.
-            If IsNumeric(String1) = True Then
+            If IsNumeric(strCmds) = True Then
                 ' A numeric argument picks the section, e.g. "1" opens OtherSettings. Numbers
                 ' other than 0 or 1 open no form.
-                iSection = CInt(String1)
-                If iSection = 0 Then
+                iSection = CInt(strCmds)
+                If iSection = TeamPublisherAdmin.modMain.eAdminSections.SharePointSettingsList Then
                     Call TeamPublisherHelper.mCommonCodes.EndProgressDialog()
                     Call subLoadSection(iSection)
                     Exit Sub
@@ -70,16 +70,16 @@ Public Module modMain
 
             If bCancel Then
 
-                If IsNumeric(String1) = True Then
-                    iSection = CInt(String1)
+                If IsNumeric(strCmds) = True Then
+                    iSection = CInt(strCmds)
                     TeamPublisherHelper.mVariables.objUISettings = New TeamPublisherHelper.cUISettings
-                    If FirstTime And iSection = 0 Then
+                    If FirstTime And iSection = TeamPublisherAdmin.modMain.eAdminSections.SharePointSettingsList Then
                     Else
                         Call TeamPublisherHelper.mCommonCodes.EndProgressDialog()
                         Call subLoadSection(iSection)
                     End If
                     Call TeamPublisherHelper.mCommonCodes.EndProgressDialog()
-                ElseIf InStr(String1, "Register") > 0 Then
+                ElseIf InStr(strCmds, "Register") > 0 Then
                     Dim oLicences As New TeamPublisherHelper.fLicense
                     oLicences.ShowDialog()
 
@@ -89,12 +89,12 @@ Public Module modMain
 
                     ' An argument that is not numeric and contains neither "Register" nor
                     ' "MappingMode" does nothing before subEnd.
-                    If InStr(String1, "MappingMode") > 0 Then
+                    If InStr(strCmds, "MappingMode") > 0 Then
                         Dim aArgument() As String
                         ' The argument is expected as "MappingMode|path|storeID|entryID". For
                         ' example, "MappingMode|Inbox|S1|E1" splits into 4 parts. With fewer than
                         ' four parts, the index raises an error that goes to ErrorHandler.
-                        aArgument = Split(String1, "|")
+                        aArgument = Split(strCmds, "|")
 
                         TeamPublisherHelper.mVariables.strRootFolderPath = aArgument(1)
                         TeamPublisherHelper.mVariables.RootFolderStoreID = aArgument(2)

@@ -17,15 +17,15 @@ Public Class ucSettingsData
         frmChooseSharePointList.SelectedListName = "TeamPublisherSettings"
         frmChooseSharePointList.SelectedSiteURL = SettingsURL
         frmChooseSharePointList.ShowDialog()
-        Dim SelectedsSiteURL As String = ""
+        Dim strSelectedSiteURL As String = ""
         ' From here on, failures while reading the result or disposing the dialog are ignored
         ' rather than sent to the handler.
         On Error Resume Next
         If Not frmChooseSharePointList Is Nothing Then
-            SelectedsSiteURL = TeamPublisherHelper.mCommonCodes.fncClearEndSlash(frmChooseSharePointList.SelectedSiteURL)
+            strSelectedSiteURL = TeamPublisherHelper.mCommonCodes.fncClearEndSlash(frmChooseSharePointList.SelectedSiteURL)
             ' An empty result leaves the previous site in place.
-            If SelectedsSiteURL <> "" Then
-                SettingsURL = SelectedsSiteURL
+            If strSelectedSiteURL <> "" Then
+                SettingsURL = strSelectedSiteURL
                 DisplayFriendlySettingsURL()
 
                 lblWarning.Text = "Now click 'Save' to continue." & vbNewLine & _
@@ -101,16 +101,16 @@ VBRig_ErrorHandler:
 
         SaveFileDialog1.Filter = "Settings URL files (*.settingURL)|*.settingURL"
         If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Dim MySettingsFile As String = SaveFileDialog1.FileName
-            If MySettingsFile <> "" Then
+            Dim strSettingsFile As String = SaveFileDialog1.FileName
+            If strSettingsFile <> "" Then
                 On Error Resume Next
-                If My.Computer.FileSystem.FileExists(MySettingsFile) = True Then
-                    My.Computer.FileSystem.DeleteFile(MySettingsFile)
+                If My.Computer.FileSystem.FileExists(strSettingsFile) = True Then
+                    My.Computer.FileSystem.DeleteFile(strSettingsFile)
                 End If
                 ' Writes the file only if the earlier delete raised no error; a failed delete or
                 ' write is reported.
                 If Err.Number = 0 Then
-                    My.Computer.FileSystem.WriteAllText(MySettingsFile, SettingsURL, False)
+                    My.Computer.FileSystem.WriteAllText(strSettingsFile, SettingsURL, False)
                 End If
                 If Err.Number <> 0 Then
                     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "SettingsData.cmdExportURLToFile_Click")

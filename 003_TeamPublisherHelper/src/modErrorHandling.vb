@@ -4,7 +4,7 @@
 ''' </summary>
 Public Module modErrorHandling
 
-    Public Sub subGlobalErrorHandler(ByVal strErrorDescription As String, ByVal intErrorNumber As Long, ByVal intErrorLine As Integer, ByVal strSubRoutine As String)
+    Public Sub subGlobalErrorHandler(ByVal strErrorDescription As String, ByVal lngErrorNumber As Long, ByVal intErrorLine As Integer, ByVal strSubRoutine As String)
         Dim strErrorMessage As String
         Dim fErrorReport As frmErrorReport
 
@@ -13,7 +13,7 @@ Public Module modErrorHandling
         strErrorMessage = My.Application.Info.Title & ": " & Application.ProductVersion & vbNewLine
         strErrorMessage = strErrorMessage & "At Line: " & intErrorLine & vbNewLine
         strErrorMessage = strErrorMessage & "In Function: " & strSubRoutine & vbNewLine
-        strErrorMessage = strErrorMessage & "Exception Number: " & intErrorNumber & vbNewLine
+        strErrorMessage = strErrorMessage & "Exception Number: " & lngErrorNumber & vbNewLine
         strErrorMessage = strErrorMessage & "Exception Description: " & strErrorDescription & vbNewLine
         strErrorMessage = strErrorMessage & "OS: " & My.Computer.Info.OSVersion & " (" & My.Computer.Info.OSPlatform & ")" & vbNewLine
 
