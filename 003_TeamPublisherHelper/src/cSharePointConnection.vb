@@ -18,7 +18,7 @@ Public Class cSharePointConnection
     ''' call.
     ''' </summary>
     Public ListGUID As String
-    Private ConnectionError As String
+    Private strUserAgent As String
 
     Private Sub SetValidServerURL()
         'Rule to check for valid server url
@@ -145,7 +145,7 @@ ErrorHandler:
     ''' Matches the Email attribute without regard to case and returns the ID attribute of the first
     ''' matching user. Returns "" when the response has no children or no user matches.
     ''' </summary>
-    Public Function GetSharePointUserLogin(ByVal objResponse As XmlNode, ByVal strUserEmalAddress As String) As String
+    Public Function GetSharePointUserLogin(ByVal objResponse As XmlNode, ByVal strUserEmailAddress As String) As String
         On Error GoTo ErrorHandler
 
         Dim strLoginID As String
@@ -160,7 +160,7 @@ ErrorHandler:
             ' gets in the XMLDocument of the Response by the GetUserCollectionFromSite() function
             For Each objUserNode In objResponse.FirstChild.ChildNodes
                 For Each objXMLAttrib In objUserNode.Attributes()
-                    If objXMLAttrib.Name = "Email" And LCase(objXMLAttrib.Value) = LCase(strUserEmalAddress) Then
+                    If objXMLAttrib.Name = "Email" And LCase(objXMLAttrib.Value) = LCase(strUserEmailAddress) Then
                         blnFound = True
                         Exit For
                     End If
@@ -266,7 +266,7 @@ ErrorHandler:
         Loop
 
         Err.Clear()
-        ConnectionError = objSOAPLists.UserAgent
+        strUserAgent = objSOAPLists.UserAgent
         Exit Function
 ErrorHandler:
         Call subGlobalErrorHandler(Err.Description & vbCrLf & vbCrLf & "strURL=" & strURL, Err.Number, Erl(), "SharePointObject.ConnectLists")
@@ -277,9 +277,7 @@ ErrorHandler:
         strServerURL = LCase(strURL)
         strServerURL = Replace(strServerURL, "http://", "")
         strServerURL = Replace(strServerURL, "https://", "")
-        Dim strPath As String
-        strPath = fncClearEndSlash(strServerURL)
-        TrimServerDisplayName = strPath
+        TrimServerDisplayName = fncClearEndSlash(strServerURL)
     End Function
     ''' <summary>
     ''' Unlike the other Connect methods, this one defaults to the plain .asmx URL. Returns False
@@ -389,7 +387,7 @@ ErrorHandler:
         Loop
 
         Err.Clear()
-        ConnectionError = objSOAPWebs.UserAgent
+        strUserAgent = objSOAPWebs.UserAgent
         ConnectWebs = blnConnected
 
         Exit Function
@@ -669,7 +667,7 @@ ErrorHandler:
 ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "SharePointObject.GetListItems")
     End Function
-    Public Function UpdateSharePointCaseFieldSchema(ByVal strChoiceField As String, ByVal strChoiceDiplayName As String, ByVal strDataType As String) As Boolean
+    Public Function UpdateSharePointCaseFieldSchema(ByVal strChoiceField As String, ByVal strChoiceDisplayName As String, ByVal strDataType As String) As Boolean
         ' this function will update the schema of the sharepoint list for case populated field
 
         On Error GoTo ErrorHandler
@@ -678,7 +676,7 @@ ErrorHandler:
         Dim xmlNewFields As XmlNode
         xmlDoc = New XmlDocument
         objFields = xmlDoc.CreateElement("Fields")
-        objFields.InnerXml = GetUpdateFieldsXML(strChoiceField, strChoiceDiplayName, strDataType)
+        objFields.InnerXml = GetUpdateFieldsXML(strChoiceField, strChoiceDisplayName, strDataType)
         Dim objResponse As XmlNode
         Dim strListID As String
 
@@ -713,7 +711,7 @@ ErrorHandler:
     ''' Only "Note" and "LookupMulti" produce field XML. Any other type shows a message box and
     ''' returns an empty string.
     ''' </summary>
-    Public Function GetUpdateFieldsXML(ByVal strChoiceField As String, ByVal strChoiceDiplayName As String, ByVal strDataType As String) As String
+    Public Function GetUpdateFieldsXML(ByVal strChoiceField As String, ByVal strChoiceDisplayName As String, ByVal strDataType As String) As String
         'Create a field XML of Installed version
         Dim strBaseXML As String
         strBaseXML = ""
@@ -722,17 +720,17 @@ ErrorHandler:
         Select Case strDataType
             Case "Note"
                 'Add a field for the revised SharePoint to establish rich text editor if the original storage is written as text data type
-                strBaseXML = NoteFieldRTF(strChoiceField, strChoiceDiplayName)
+                strBaseXML = NoteFieldRTF(strChoiceField, strChoiceDisplayName)
             Case "LookupMulti"
                 'Add new xml for allowing multiple values in Hyperlink field
-                strBaseXML = LookUpFieldMultipleValues(strChoiceField, strChoiceDiplayName)
+                strBaseXML = LookUpFieldMultipleValues(strChoiceField, strChoiceDisplayName)
             Case Else
                 MsgBox("SSS")
         End Select
 
         GetUpdateFieldsXML = strBaseXML
     End Function
-    Public Function PopulateListValuesToChoiceField(ByVal strChoiceField As String, ByVal strChoiceDiplayName As String, ByVal VarList As Object) As Boolean
+    Public Function PopulateListValuesToChoiceField(ByVal strChoiceField As String, ByVal strChoiceDisplayName As String, ByVal VarList As Object) As Boolean
         ' this function will update the schema of the sharepoint list to populate the "case populated list"
 
         On Error GoTo ErrorHandler
@@ -741,7 +739,7 @@ ErrorHandler:
         Dim xmlNewFields As XmlNode
         xmlDoc = New XmlDocument
         objFields = xmlDoc.CreateElement("Fields")
-        objFields.InnerXml = ChoicesValuesSP(strChoiceField, strChoiceDiplayName, VarList)
+        objFields.InnerXml = ChoicesValuesSP(strChoiceField, strChoiceDisplayName, VarList)
         Dim objResponse As XmlNode
         Dim strListID As String
 
