@@ -68,11 +68,11 @@ L0:
 
         On Error Resume Next
         Dim strTemp As String
-        Dim lngTemp As Integer
+        Dim intSlashPos As Integer
         strTemp = AddHTTPToSite(strRawSite)
-        lngTemp = InStr(9, strTemp, "/")
-        If lngTemp > 0 Then
-            strTemp = Left(strTemp, lngTemp)
+        intSlashPos = InStr(9, strTemp, "/")
+        If intSlashPos > 0 Then
+            strTemp = Left(strTemp, intSlashPos)
         End If
         GetRootSiteURL = strTemp
         Err.Clear()
@@ -80,12 +80,9 @@ L0:
     End Function
 
     Function EncodeFolderPath(ByVal strPath As String) As String
-        Dim strCurPath As String
-
         ' Backslash separates registry key levels. Swapping it for * keeps a whole path as one key
         ' name.
-        strCurPath = Replace(strPath, "\", "*")
-        EncodeFolderPath = strCurPath
+        EncodeFolderPath = Replace(strPath, "\", "*")
     End Function
 
     Public Sub WriteSettingToRegistry(ByVal strSection As String, ByVal strFieldName As String, ByVal strValue As String)
@@ -106,7 +103,7 @@ L0:
 subGlobalErrorHandler(Err.Description, Err.Number, Erl, "WriteSettingToRegistry")
     End Sub 'WriteSettingToRegistry
 
-    Public Function ReadSettingFromRegistry(ByVal strSection As String, ByVal strFieldName As String, Optional ByVal byDefaultVal As String = "") As String
+    Public Function ReadSettingFromRegistry(ByVal strSection As String, ByVal strFieldName As String, Optional ByVal strDefaultVal As String = "") As String
         Dim strRet As String, strKey As String
 
         If strSection = "" Then
@@ -119,7 +116,7 @@ subGlobalErrorHandler(Err.Description, Err.Number, Erl, "WriteSettingToRegistry"
 
         ' A missing value and a stored empty string both give the default.
         If strRet = "" Then
-            strRet = byDefaultVal
+            strRet = strDefaultVal
         End If
         ReadSettingFromRegistry = strRet
         Err.Clear()
@@ -180,14 +177,14 @@ subGlobalErrorHandler(Err.Description, Err.Number, Erl, "ReadSettingFromRegistry
         Err.Clear()
     End Sub
 
-    Public Sub LaunchDPSInformer(ByVal intMessage As String)
+    Public Sub LaunchDPSInformer(ByVal strMessage As String)
         Dim strInformerPath As String
         On Error GoTo L0
         ' The informer executable must sit in the application directory. The message goes to it as
         ' its command-line argument.
         strInformerPath = fncClearEndSlash(My.Application.Info.DirectoryPath) & "\PublisherInformerSP.exe"
         If My.Computer.FileSystem.FileExists(strInformerPath) Then
-            System.Diagnostics.Process.Start(strInformerPath, intMessage)
+            System.Diagnostics.Process.Start(strInformerPath, strMessage)
         Else
             MsgBox(strInformerPath & " does not exists")
         End If
@@ -205,32 +202,32 @@ L0:
     ''' cut down to what follows its head section.
     ''' </summary>
     Public Function GetCaseBodyOptimizedForSharePoint(ByVal objSafeItem As Object, Optional ByVal strID As String = "") As String
-        Dim strBody As String, strLink As String, strURL As String, strUniqueAttach As String, oneAttach As Object
+        Dim strBody As String, strLink As String, strURL As String, strContentID As String, objAttach As Object
         'I am going to change the links for the embedded images from cid: to a URL link.
 
         On Error GoTo L0
 
         strBody = objSafeItem.HTMLBody
-        For Each oneAttach In objSafeItem.Attachments
-            strUniqueAttach = ""
+        For Each objAttach In objSafeItem.Attachments
+            strContentID = ""
             ' This is the attachment's content ID, the value a cid: reference in the HTML carries.
             ' Attachments without one are left alone.
-            strUniqueAttach = Trim(oneAttach.Fields(&H3712001E))
-            If strUniqueAttach <> "" Then
+            strContentID = Trim(objAttach.Fields(&H3712001E))
+            If strContentID <> "" Then
                 If strID = "" Then
                     ' With no item ID, the URL carries the literal marker **X** where the item ID
                     ' goes.
-                    strURL = fncClearEndSlash(objSelectedConfigureList.ListSiteURL) & "/Lists/" & objSelectedConfigureList.ListName & "/Attachments/" & "**X**" & "/" & oneAttach.filename
+                    strURL = fncClearEndSlash(objSelectedConfigureList.ListSiteURL) & "/Lists/" & objSelectedConfigureList.ListName & "/Attachments/" & CASE_ID_CID & "/" & objAttach.filename
                 Else
-                    strURL = fncClearEndSlash(objSelectedConfigureList.ListSiteURL) & "/Lists/" & objSelectedConfigureList.ListName & "/Attachments/" & strID & "/" & oneAttach.filename
+                    strURL = fncClearEndSlash(objSelectedConfigureList.ListSiteURL) & "/Lists/" & objSelectedConfigureList.ListName & "/Attachments/" & strID & "/" & objAttach.filename
                 End If
                 ' Replace is case-sensitive here, so the cid: text must match the body exactly.
-                strBody = Replace(strBody, "cid:" & strUniqueAttach, strURL)
+                strBody = Replace(strBody, "cid:" & strContentID, strURL)
             End If
         Next
-        Dim temp As String = fncGetFilteredBodyForSP(strBody)
-        If temp <> "" Then
-            strBody = "<html><head><title></title></head>" & temp
+        Dim strFilteredBody As String = fncGetFilteredBodyForSP(strBody)
+        If strFilteredBody <> "" Then
+            strBody = "<html><head><title></title></head>" & strFilteredBody
         End If
         GetCaseBodyOptimizedForSharePoint = strBody
 
@@ -241,7 +238,7 @@ L0:
 
     Public Function fncGetFilteredBodyForSP(ByVal strHTMLDoc As String) As String
         Dim strSearch As String
-        Dim intIndex As Long
+        Dim lngIndex As Long
 
         On Error GoTo L0
 
@@ -249,18 +246,18 @@ L0:
         ' is then used on the original text.
         strSearch = UCase(strHTMLDoc)
 
-        intIndex = InStr(1, strSearch, "</HEAD>")
-        If intIndex = 0 Then 'HEAD is not closed.
+        lngIndex = InStr(1, strSearch, "</HEAD>")
+        If lngIndex = 0 Then 'HEAD is not closed.
             fncGetFilteredBodyForSP = strHTMLDoc
             Exit Function
         Else
             'HEAD seems to be closed save the body part of html.
-            If intIndex > 0 Then
+            If lngIndex > 0 Then
                 ' Adding 7 skips the length of "</HEAD>". If it starts at 20, the returned text
                 ' begins at 27.
-                intIndex = intIndex + 7
+                lngIndex = lngIndex + 7
             End If
-            strSearch = Mid(strHTMLDoc, intIndex)
+            strSearch = Mid(strHTMLDoc, lngIndex)
             fncGetFilteredBodyForSP = strSearch
         End If
         Exit Function
@@ -294,7 +291,7 @@ L0:
 
     Public Function GetOutlookFolderFromStoreIDEntryID(ByVal StoreID As String, ByVal EntryID As String)
         On Error GoTo L0
-        Dim ItemNew As Outlook.MAPIFolder
+        Dim oufFolder As Outlook.MAPIFolder
 
         If ounCurrNameSpace Is Nothing Then
             subGetRootCurrent(Outlook.OlDefaultFolders.olFolderCalendar)
@@ -302,19 +299,19 @@ L0:
 
         If Not ounCurrNameSpace Is Nothing Then
 
-            ' If the IDs cannot be resolved, ItemNew stays Nothing and the function returns
+            ' If the IDs cannot be resolved, oufFolder stays Nothing and the function returns
             ' Nothing.
             On Error Resume Next
-            ItemNew = ounCurrNameSpace.GetFolderFromID(EntryID, StoreID)
+            oufFolder = ounCurrNameSpace.GetFolderFromID(EntryID, StoreID)
             Err.Clear()
 
-            If Not ItemNew Is Nothing Then
-                GetOutlookFolderFromStoreIDEntryID = ItemNew
+            If Not oufFolder Is Nothing Then
+                GetOutlookFolderFromStoreIDEntryID = oufFolder
             End If
 
         End If
 
-        ItemNew = Nothing
+        oufFolder = Nothing
 
         Exit Function
 L0:
@@ -450,7 +447,6 @@ L0:
     End Function
 
     Public Function GetDateFromString(ByVal strDate As String) As Date
-        Dim dtDate As Date = FromTeamTimeSheetDateFormat(strDate)
-        Return dtDate
+        Return FromTeamTimeSheetDateFormat(strDate)
     End Function
 End Module
