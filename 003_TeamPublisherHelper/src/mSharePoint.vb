@@ -390,7 +390,7 @@ L0:
         Dim objAttributeNode As System.Xml.XmlAttribute
         Dim objResponse As System.Xml.XmlNode
         Dim strReferenceID As String
-        Dim strReferencePath As String = ""
+        Dim strBatchXML As String = ""
 
         strReferenceID = ""
 
@@ -424,18 +424,18 @@ L0:
         If objSharePoint Is Nothing = False Then
 
             'Replace the CID token in the body with cases reference number
-            strReferencePath = Replace("<Method ID='1' Cmd='Update'>", "'", """")
-            strReferencePath = strReferencePath & "<Field Name='ID'>" & strReportID & "</Field>"
+            strBatchXML = Replace("<Method ID='1' Cmd='Update'>", "'", """")
+            strBatchXML = strBatchXML & "<Field Name='ID'>" & strReportID & "</Field>"
 
             If blnIncludeBodyUpdate Then
                 ' The case token in the body is replaced by the item ID. Example: "Ref **X**" with
                 ' ID 42 becomes "Ref 42".
-                strReferencePath = strReferencePath & fncAddField(objBodyNamePair.FieldName, _
+                strBatchXML = strBatchXML & fncAddField(objBodyNamePair.FieldName, _
                                 Replace(objBodyNamePair.FieldValue, CASE_ID_CID, strReportID))
             End If
-            strReferencePath = strReferencePath & "</Method>"
+            strBatchXML = strBatchXML & "</Method>"
 
-            objResponse = objSharePoint.UpdateListItems(strReferencePath)
+            objResponse = objSharePoint.UpdateListItems(strBatchXML)
 
             If Not (objResponse Is Nothing) Then
                 If objResponse.HasChildNodes Then
@@ -458,7 +458,7 @@ L0:
         Exit Function
 L0:
 
-        subGlobalErrorHandler(Err.Description & vbCrLf & vbCrLf & strReferencePath, Err.Number, Erl, "modSharePoint.UpdateCaseBodyInSharePoint")
+        subGlobalErrorHandler(Err.Description & vbCrLf & vbCrLf & strBatchXML, Err.Number, Erl, "modSharePoint.UpdateCaseBodyInSharePoint")
 
     End Function
 
@@ -477,7 +477,7 @@ L0:
         Dim objAttributeNode As System.Xml.XmlAttribute
         Dim objResponse As System.Xml.XmlNode
         Dim strError As String
-        Dim strReferencePath As String = ""
+        Dim strBatchXML As String = ""
 
         blnReturnValue = True
         blnFunctionSuccess = False
@@ -503,11 +503,11 @@ L0:
 
         On Error GoTo L0
         If objSharePoint Is Nothing = False Then
-            strReferencePath = Replace("<Method ID='1' Cmd='Delete'>", "'", """")
-            strReferencePath = strReferencePath & "<Field Name='ID'>" & strCaseID & "</Field>"
-            strReferencePath = strReferencePath & "</Method>"
+            strBatchXML = Replace("<Method ID='1' Cmd='Delete'>", "'", """")
+            strBatchXML = strBatchXML & "<Field Name='ID'>" & strCaseID & "</Field>"
+            strBatchXML = strBatchXML & "</Method>"
 
-            objResponse = objSharePoint.UpdateListItems(strReferencePath)
+            objResponse = objSharePoint.UpdateListItems(strBatchXML)
 
             If Not (objResponse Is Nothing) Then
                 If objResponse.HasChildNodes Then
@@ -531,7 +531,7 @@ L0:
         Exit Function
 L0:
 
-        subGlobalErrorHandler(Err.Description & vbCrLf & vbCrLf & strReferencePath, Err.Number, Erl, "modSharePoint.DeleteItemFromSharePoint")
+        subGlobalErrorHandler(Err.Description & vbCrLf & vbCrLf & strBatchXML, Err.Number, Erl, "modSharePoint.DeleteItemFromSharePoint")
 
     End Function
 
@@ -543,7 +543,7 @@ L0:
     ''' or the mode is none of the three. The return value is set before any upload, so upload
     ''' errors do not change it.
     ''' </summary>
-    Public Function PerformSharePointOperation(ByRef iOperationMode As String, ByVal dicFieldsToUpdate As Dictionary(Of String, cNameValuePair), ByRef dictAttachments As Dictionary(Of String, cNameValuePair), Optional ByVal strReportID As String = "0") As String
+    Public Function PerformSharePointOperation(ByRef strOperationMode As String, ByVal dicFieldsToUpdate As Dictionary(Of String, cNameValuePair), ByRef dictAttachments As Dictionary(Of String, cNameValuePair), Optional ByVal strReportID As String = "0") As String
 
         Dim blnReturnValue As Boolean
         Dim strListGUID As String
@@ -553,9 +553,9 @@ L0:
         Dim objAttrib As cNameValuePair
         Dim objResponse As System.Xml.XmlNode
         Dim intLoops As Integer
-        Dim strAttachFilePath As String
+        Dim strAttachFileName As String
         Dim strReferenceID As String
-        Dim strReferencePath As String = ""
+        Dim strBatchXML As String = ""
 
         strReferenceID = ""
 
@@ -586,31 +586,31 @@ L0:
         If Not objSharePoint Is Nothing Then
 retryoperation:
 
-            If iOperationMode = "New" Then
-                strReferencePath = Replace("<Method ID='1' Cmd='New'>", "'", """")
-            ElseIf iOperationMode = "Update" Then
-                strReferencePath = Replace("<Method ID='1' Cmd='Update'>", "'", """")
-                strReferencePath = strReferencePath & "<Field Name='ID'>" & strReportID & "</Field>"
-            ElseIf iOperationMode = "Delete" Then
-                strReferencePath = Replace("<Method ID='1' Cmd='Delete'>", "'", """")
-                strReferencePath = strReferencePath & "<Field Name='ID'>" & strReportID & "</Field>"
+            If strOperationMode = "New" Then
+                strBatchXML = Replace("<Method ID='1' Cmd='New'>", "'", """")
+            ElseIf strOperationMode = "Update" Then
+                strBatchXML = Replace("<Method ID='1' Cmd='Update'>", "'", """")
+                strBatchXML = strBatchXML & "<Field Name='ID'>" & strReportID & "</Field>"
+            ElseIf strOperationMode = "Delete" Then
+                strBatchXML = Replace("<Method ID='1' Cmd='Delete'>", "'", """")
+                strBatchXML = strBatchXML & "<Field Name='ID'>" & strReportID & "</Field>"
             End If
 
             ' Delete sends only the ID; field values are sent only for New and Update.
-            If iOperationMode <> "Delete" Then
+            If strOperationMode <> "Delete" Then
                 For Each objAttrib In dicFieldsToUpdate.Values
-                    strReferencePath = strReferencePath & fncAddField(objAttrib.FieldName, objAttrib.FieldValue)
+                    strBatchXML = strBatchXML & fncAddField(objAttrib.FieldName, objAttrib.FieldValue)
                 Next
             End If
 
-            strReferencePath = strReferencePath & "</Method>"
+            strBatchXML = strBatchXML & "</Method>"
 
-            objResponse = objSharePoint.UpdateListItems(strReferencePath)
+            objResponse = objSharePoint.UpdateListItems(strBatchXML)
 
             If Not (objResponse Is Nothing) Then
                 If objResponse.HasChildNodes Then
                     If objResponse.FirstChild.HasChildNodes Then
-                        If iOperationMode = "New" Then
+                        If strOperationMode = "New" Then
                             ' The ows_ID attribute is read by child position: the third child for
                             ' New, the second for Update. If the response has a different layout,
                             ' no ID is found and the Update retry below takes effect.
@@ -620,14 +620,14 @@ retryoperation:
                                     Exit For
                                 End If
                             Next
-                        ElseIf iOperationMode = "Update" Then
+                        ElseIf strOperationMode = "Update" Then
                             For Each objAttributeNode In objResponse.FirstChild.ChildNodes(1).Attributes
                                 If objAttributeNode.Name = "ows_ID" Then
                                     strReferenceID = objAttributeNode.Value
                                     Exit For
                                 End If
                             Next
-                        ElseIf iOperationMode = "Delete" Then
+                        ElseIf strOperationMode = "Delete" Then
                             ' For Delete, the first child holds a result code. The zero code and
                             ' 0x81020016 both count as success and become "-1". Any other code is
                             ' shown to the user together with the text of the second child. That
@@ -649,12 +649,12 @@ retryoperation:
             End If
 
             ' An Update that comes back with no ID is retried once as a New item. intLoops starts
-            ' at 0, so the jump back happens at most once. Because iOperationMode is ByRef, the
+            ' at 0, so the jump back happens at most once. Because strOperationMode is ByRef, the
             ' caller then sees "New". The retry sends the same fields without the ID field. If
             ' that second try also returns nothing, the function returns "".
-            If strReferenceID = "" And iOperationMode = "Update" Then
+            If strReferenceID = "" And strOperationMode = "Update" Then
                 If intLoops < 1 Then
-                    iOperationMode = "New"
+                    strOperationMode = "New"
                     intLoops = intLoops + 1
                     GoTo retryoperation
                 End If
@@ -666,17 +666,17 @@ retryoperation:
 
             'Attach any attachments
             If strReferenceID <> "" Then
-                If iOperationMode <> "Delete" Then
+                If strOperationMode <> "Delete" Then
                     Dim objElement As System.Xml.XmlNode
                     ' On Update, files already attached to the item are not uploaded again. The
                     ' match uses the lower-cased server file name, so only dictionary keys in
                     ' lower case can match. A matched entry's temporary file is deleted and the
                     ' entry is removed from the caller's dictionary.
-                    If iOperationMode = "Update" Then
-                        Dim objAttributes As System.Xml.XmlNode = objSharePoint.objSOAPLists.GetAttachmentCollection(strSearchKey, strReferenceID)
-                        If objAttributes.HasChildNodes Then
+                    If strOperationMode = "Update" Then
+                        Dim objAttachments As System.Xml.XmlNode = objSharePoint.objSOAPLists.GetAttachmentCollection(strSearchKey, strReferenceID)
+                        If objAttachments.HasChildNodes Then
                             Dim strFileName As String
-                            For Each objElement In objAttributes.ChildNodes
+                            For Each objElement In objAttachments.ChildNodes
                                 strFileName = LCase(fncGetFileName(objElement.InnerText))
                                 If dictAttachments.ContainsKey(strFileName) Then
                                     On Error Resume Next
@@ -700,9 +700,9 @@ retryoperation:
                         ' not stop the rest.
                         For Each objAttrib In dictAttachments.Values
                             If My.Computer.FileSystem.FileExists(objAttrib.FieldValue) = True Then
-                                strAttachFilePath = My.Computer.FileSystem.GetName(objAttrib.FieldValue)
+                                strAttachFileName = My.Computer.FileSystem.GetName(objAttrib.FieldValue)
                                 On Error Resume Next
-                                objSharePoint.objSOAPLists.AddAttachment(strSearchKey, strReferenceID, strAttachFilePath, FileToByte(objAttrib.FieldValue))
+                                objSharePoint.objSOAPLists.AddAttachment(strSearchKey, strReferenceID, strAttachFileName, FileToByte(objAttrib.FieldValue))
                                 On Error Resume Next
                                 My.Computer.FileSystem.DeleteFile(objAttrib.FieldValue)
                                 Err.Clear()
@@ -718,7 +718,7 @@ retryoperation:
         Exit Function
 L6:
 
-        subGlobalErrorHandler(Err.Description & vbCrLf & vbCrLf & strReferencePath, Err.Number, Erl, "modSharePoint.PerformSharePointOperation")
+        subGlobalErrorHandler(Err.Description & vbCrLf & vbCrLf & strBatchXML, Err.Number, Erl, "modSharePoint.PerformSharePointOperation")
     End Function
 
     ''' <summary>
@@ -770,8 +770,8 @@ L6:
             Exit Function
         End If
 
-        strFolder = CStr(mCommonCodes.fncClearEndSlash(My.Computer.FileSystem.SpecialDirectories.Temp) & "\" & _
-                        "TPOS_" & mCommonCodes.GetRandom(999999, 111111))
+        strFolder = mCommonCodes.fncClearEndSlash(My.Computer.FileSystem.SpecialDirectories.Temp) & "\" & _
+                        "TPOS_" & mCommonCodes.GetRandom(999999, 111111)
 
         On Error Resume Next
         ' A leftover folder with the same random name is emptied and removed so that only this
