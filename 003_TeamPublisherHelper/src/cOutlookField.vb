@@ -54,8 +54,8 @@ L0:
         On Error GoTo L0
         Dim objOFField As cOutlookField
         Dim objArray As Object = Split(StringToParse, ":")
-        For Each document_value As Object In objArray
-            Dim objFields As Object = Split(document_value, ";")
+        For Each objFieldRecord As Object In objArray
+            Dim objFields As Object = Split(objFieldRecord, ";")
             objOFField = New cOutlookField
             With objOFField
                 .FieldName = objFields(0)

@@ -99,9 +99,9 @@ ErrorHandler:
 				GetDataType = "Yes/No"
 			Case 19
 				GetDataType = "Combination"
-			Case 1000000
+			Case cOutlookField.TypeConstants.MultiLineText
 				GetDataType = "Note"
-			Case 2000000
+			Case cOutlookField.TypeConstants.Choice
 				GetDataType = "Choice"
 			Case 20
 				GetDataType = "Integer"
