@@ -150,9 +150,7 @@ L0:
     ''' </summary>
     Public Function GetConfigureListFromKey(ByVal strKey As String) As cConfiguredList
         On Error GoTo L0
-        Dim objList As cConfiguredList = Nothing
-        objList = GetConfigureObjectFromDictionary(strKey, objConfiguredLists)
-        Return objList
+        Return GetConfigureObjectFromDictionary(strKey, objConfiguredLists)
         Exit Function
 L0:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "TeamSettings.GetCommonConfigureListFromKey")

@@ -143,7 +143,7 @@ ErrorHandler:
 	subGlobalErrorHandler(Err.Description, Err.Number, Erl, "TeamSettings.ReadAllGeneralSettingsFromDictionary")
 End Sub
 
-    Private Sub SaveAllGeneralSettingsFromDictionary()
+    Private Sub SaveAllGeneralSettingsToDictionary()
         On Error GoTo ErrorHandler
 
         With objGeneralSettings
@@ -311,7 +311,7 @@ End Function
             Call WriteSettingToRegistry("", "ConfiguredListsContact", objConfiguredListsContact.ToStringValues)
             Call WriteSettingToRegistry("", "ConfiguredLists", objConfiguredLists.ToStringValues)
         End If
-        mCommonCodes.subSendMessage(0)
+        mCommonCodes.subSendMessage(enRefreshType.RefreshAddInState)
 Exit Sub
 ErrorHandler:
 	subGlobalErrorHandler(Err.Description, Err.Number, Erl, "TeamSettings.SaveTeamSettingsToRegistry")
@@ -329,7 +329,7 @@ End Sub
         On Error GoTo ErrorHandler
 
         'Save all settings
-        Call SaveAllGeneralSettingsFromDictionary()
+        Call SaveAllGeneralSettingsToDictionary()
         strFieldsXML = mSharePoint.fncAddField("strTPS0", objGeneralSettings.ToStringText)
         SaveOtherSettingsToSharePointItem = UpdateSettingsDataItem(strFieldsXML)
 
@@ -433,11 +433,11 @@ End Function
     ''=============================================================================
     ''ReturnValue - the outcome of setting up of SharePoint checklist is returned(Boolean)
 
-    Dim boolListExists As Boolean = False
-    Dim boolSettingsItemIDCreated As Boolean = False
+    Dim blnListExists As Boolean = False
+    Dim blnSettingsItemCreated As Boolean = False
 
     On Error GoTo ErrorHandler
-    boolSettingsItemIDCreated = False
+    blnSettingsItemCreated = False
 
     objSettingsDataSharePoint = New cSharePointConnection
     If objMySettings Is Nothing Then
@@ -456,8 +456,8 @@ End Function
                     If .AddList("Settings data for Team Publisher for Outlook and SharePoint") Then
                         If .AddNewFields(GetAddSettingsFieldsXML()) Then
                             If .AddSettingItem() Then
-                                boolSettingsItemIDCreated = True
-                                boolListExists = True
+                                blnSettingsItemCreated = True
+                                blnListExists = True
                             End If
                         End If
                     End If
@@ -465,24 +465,24 @@ End Function
             End If
         Else
             'Settings exists
-            boolListExists = True
+            blnListExists = True
             If Not Me.SettingsItemExists() Then
                 'if setting item is not available
                 If blnClientMode Then
                     'silently dont update/exit for user without setting(page) access but with outlook access
-                    boolListExists = False
+                    blnListExists = False
                 Else
                     'Setting list is there but the setting item is not there
                     'Seems like admin deleted the data like 'team rule/names
                     If objSettingsDataSharePoint.AddSettingItem() Then
-                        boolSettingsItemIDCreated = True
+                        blnSettingsItemCreated = True
                     Else
-                        boolListExists = False
+                        blnListExists = False
                     End If
                 End If
             End If
         End If
-        If boolListExists = True Then
+        If blnListExists = True Then
             '========================================================
             'Review the fields and add if missing
             '========================================================
@@ -497,13 +497,13 @@ End Function
         End If
         ' A new settings item is filled with initial option values and written straight back to
         ' SharePoint.
-        If boolSettingsItemIDCreated Then
+        If blnSettingsItemCreated Then
             Call Me.InitializeSettingsListData()
             Call Me.SaveInitialSettings()
         End If
     End If
 
-    SetupSettingsDataList = boolListExists
+    SetupSettingsDataList = blnListExists
     Exit Function
 ErrorHandler:
 	subGlobalErrorHandler(Err.Description, Err.Number, Erl, "TeamSettings.SetupSettingsDataList")
@@ -526,7 +526,6 @@ End Sub
         Dim Response As XmlNode
         Dim strQueryXML As String = ""
         Dim strFieldsXML As String = ""
-        Dim strResultXML As String = ""
 
         strFieldsXML = mSharePoint.GetSharePointFieldXML("Title")
         strQueryXML = GetSettingsDataQueryXML
@@ -572,7 +571,7 @@ End Function
     Public Function FieldExistInSharePointList(ByVal objResponse As XmlNode, ByVal strFieldName As String) As Boolean
         On Error GoTo ErrorHandler
         Dim FieldAttribute As XmlAttribute
-        Dim fldExists As Boolean = False
+        Dim blnFieldExists As Boolean = False
         On Error GoTo ErrorHandler
         If objResponse IsNot Nothing Then
             Dim strResponseXML As String = objResponse.InnerXml
@@ -580,10 +579,10 @@ End Function
             ' the attribute order, the spacing and the Note type must all appear as written, or
             ' the field counts as missing.
             If InStr(strResponseXML, "<Field Type=" & Chr(34) & "Note" & Chr(34) & " Name=" & Chr(34) & strFieldName & Chr(34)) > 0 Then
-                fldExists = True
+                blnFieldExists = True
             End If
         End If
-        FieldExistInSharePointList = fldExists
+        FieldExistInSharePointList = blnFieldExists
         FieldAttribute = Nothing
 Exit Function
 ErrorHandler:
@@ -660,10 +659,7 @@ End Function
 
     Public Function GetConfigureListFromKey(ByVal strKey As String) As cConfiguredList
         On Error GoTo ErrorHandler
-        Dim objConfiguredList As cConfiguredList = Nothing
-
-        objConfiguredList = GetConfigureObjectFromDictionary(strKey, objConfiguredLists)
-        GetConfigureListFromKey = objConfiguredList
+        GetConfigureListFromKey = GetConfigureObjectFromDictionary(strKey, objConfiguredLists)
 Exit Function
 ErrorHandler:
 	subGlobalErrorHandler(Err.Description, Err.Number, Erl, "TeamSettings.GetCommonConfigureListFromKey")
