@@ -97,21 +97,21 @@ L0:
         ' Example String Would be:
         ' OutlookFieldName;SharePointField:SecondOutlookFieldName;SecondSharePointField
 
-        Dim strAllFields As Object = Split(strFieldMappings, ":")
+        Dim aryAllFields As Object = Split(strFieldMappings, ":")
 
         Dim intCounter As Long = 0
 
-        For Each strPropertyMapping As Object In strAllFields
+        For Each strPropertyMapping As Object In aryAllFields
 
             intCounter = intCounter + 1
 
             ' A pair without ";" raises an error here, and the mappings parsed before it are kept.
-            Dim strPropertyMappingInformation As Object = Split(strPropertyMapping, ";")
+            Dim aryMappingParts As Object = Split(strPropertyMapping, ";")
 
             objMapping = New cMapping
             With objMapping
-                .OutlookField = strPropertyMappingInformation(0)
-                .SharePointField = strPropertyMappingInformation(1)
+                .OutlookField = aryMappingParts(0)
+                .SharePointField = aryMappingParts(1)
             End With
 
             ' When an Outlook field is duplicated, the first mapping wins.

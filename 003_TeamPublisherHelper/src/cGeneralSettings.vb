@@ -117,17 +117,17 @@ ErrorHandler:
     ''' </summary>
     Public Sub FromString(ByVal StringToParse As String)
         Dim NewSetting As cGeneralSetting
-        Dim obj As Object
-        Dim OneConfiguredList As Object
+        Dim aryPairs As Object
+        Dim objSettingPair As Object
         On Error GoTo ErrorHandler
         If (StringToParse = "") Then Exit Sub
         ' Pairs are separated by ":", and each name and value by ";", with both parts decoded.
         ' A pair without ";" fails at arr(1) and ends parsing, keeping the pairs read so far.
-        obj = Split(StringToParse, ":")
+        aryPairs = Split(StringToParse, ":")
         dicList = New Dictionary(Of String, cGeneralSetting)
-        For Each OneConfiguredList In obj
+        For Each objSettingPair In aryPairs
             Dim arr As Object
-            arr = Split(OneConfiguredList, ";")
+            arr = Split(objSettingPair, ";")
             NewSetting = New cGeneralSetting()
             With NewSetting
                 .strPropName = mCommonCodes.DecodeValue(arr(0))
@@ -148,13 +148,13 @@ ErrorHandler:
     ''' pairs are joined by ":". An empty dictionary gives "".
     ''' </summary>
     Public Function ToStringText() As String
-        Dim NewSetting As cGeneralSetting
+        Dim objSetting As cGeneralSetting
         Dim strValue As String
         Dim strCombined As String = ""
         On Error GoTo ErrorHandler
         If (dicList.Count > 0) Then
-            For Each NewSetting In dicList.Values
-                With NewSetting
+            For Each objSetting In dicList.Values
+                With objSetting
                     strValue = mCommonCodes.EncodeValue(.strPropName) & ";"
                     strValue = strValue & mCommonCodes.EncodeValue(.strPropValue)
                 End With
@@ -166,7 +166,7 @@ ErrorHandler:
             Next
         End If
         ToStringText = strCombined
-        NewSetting = Nothing
+        objSetting = Nothing
         Exit Function
 ErrorHandler:
         modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl, "OutlookSettings.ToString")
