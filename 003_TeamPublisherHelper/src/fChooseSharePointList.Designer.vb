@@ -34,7 +34,7 @@ Partial Class fChooseSharePointList
         Me.Label3 = New System.Windows.Forms.Label()
         Me.cmdRetrieveLists = New System.Windows.Forms.Button()
         Me.PanelTop = New System.Windows.Forms.Panel()
-        Me.txtSiteURL = New System.Windows.Forms.ComboBox()
+        Me.cboSiteURL = New System.Windows.Forms.ComboBox()
         Me.lblWarning = New System.Windows.Forms.Label()
         Me.PanelBottom = New System.Windows.Forms.Panel()
         Me.lblWait = New System.Windows.Forms.Label()
@@ -118,7 +118,7 @@ Partial Class fChooseSharePointList
         'PanelTop
         '
         Me.PanelTop.Controls.Add(Me.chkShowSubsites)
-        Me.PanelTop.Controls.Add(Me.txtSiteURL)
+        Me.PanelTop.Controls.Add(Me.cboSiteURL)
         Me.PanelTop.Controls.Add(Me.lblWarning)
         Me.PanelTop.Controls.Add(Me.lblEnterChoose)
         Me.PanelTop.Controls.Add(Me.Label3)
@@ -129,14 +129,14 @@ Partial Class fChooseSharePointList
         Me.PanelTop.Size = New System.Drawing.Size(508, 64)
         Me.PanelTop.TabIndex = 9
         '
-        'txtSiteURL
+        'cboSiteURL
         '
-        Me.txtSiteURL.FormattingEnabled = True
-        Me.txtSiteURL.Location = New System.Drawing.Point(6, 26)
-        Me.txtSiteURL.Name = "txtSiteURL"
-        Me.txtSiteURL.Size = New System.Drawing.Size(394, 21)
-        Me.txtSiteURL.Sorted = True
-        Me.txtSiteURL.TabIndex = 10
+        Me.cboSiteURL.FormattingEnabled = True
+        Me.cboSiteURL.Location = New System.Drawing.Point(6, 26)
+        Me.cboSiteURL.Name = "cboSiteURL"
+        Me.cboSiteURL.Size = New System.Drawing.Size(394, 21)
+        Me.cboSiteURL.Sorted = True
+        Me.cboSiteURL.TabIndex = 10
         '
         'lblWarning
         '
@@ -281,6 +281,6 @@ Partial Class fChooseSharePointList
     Friend WithEvents lblWarning As System.Windows.Forms.Label
     Friend WithEvents lblWait As System.Windows.Forms.Label
     Public WithEvents pb As AMTWebEditNET.ProgBarPlus
-    Friend WithEvents txtSiteURL As System.Windows.Forms.ComboBox
+    Friend WithEvents cboSiteURL As System.Windows.Forms.ComboBox
     Friend WithEvents chkShowSubsites As System.Windows.Forms.CheckBox
 End Class

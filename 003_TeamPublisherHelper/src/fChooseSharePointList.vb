@@ -37,9 +37,7 @@ Public Class fChooseSharePointList
             strTemp = Strings.Left(strTemp, longPos)
         End If
 
-        Dim strReturnURL = fncClearEndSlash(strTemp)
-
-        GetParentSiteURL = strReturnURL
+        GetParentSiteURL = fncClearEndSlash(strTemp)
 
 PROC_EXIT:
         Exit Function
@@ -78,38 +76,36 @@ PROC_ERR:
         GoTo PROC_EXIT
     End Function
 
-    Private Sub RetreiveSharePointList(Optional ByVal blnStartUp As Boolean = False)
+    Private Sub RetrieveSharePointList(Optional ByVal blnStartUp As Boolean = False)
 
         On Error GoTo PROC_ERR
 
         objSharePoint = New cSharePointConnection
-        Dim strSelectedSiteURL As String = ""
         Dim blnAddList As Boolean
         Dim i As Integer
 
         Dim objWebNamesAndURLs As Dictionary(Of String, cField) = Nothing 'Save address of all webs from the current url
         Dim objListNameGUIDs As Dictionary(Of String, cField) = Nothing 'Used to hold all of the lists returned from the selected web
-        Dim objSiteNode As TreeNode
         Dim objWeb As cField
         Dim objList As cField
         Dim objListNode As TreeNode
         Dim objNode As TreeNode = Nothing
 
         Dim strSiteURL As String = ""
-        Dim strTempURL As String = ""
+        Dim strSavedListName As String = ""
 
         lblWarning.Visible = False
 
         'clear all treenodes
         tvSites.Nodes.Clear()
 
-        If Trim(txtSiteURL.Text) = "" Then Exit Sub
+        If Trim(cboSiteURL.Text) = "" Then Exit Sub
 
-        strTempURL = strListName
+        strSavedListName = strListName
         strListName = ""
 
         'Get the site URL
-        strSiteURL = GetSiteURLAndListName(Trim(txtSiteURL.Text), strListName)
+        strSiteURL = GetSiteURLAndListName(Trim(cboSiteURL.Text), strListName)
 
         objSharePoint.ServerPath = strSiteURL
         lblWarning.Text = "Please wait... connecting to site!"
@@ -133,12 +129,12 @@ PROC_ERR:
 
         ' Puts the saved list name back, so the preselection in the list loop matches the name
         ' from the saved settings, not one parsed from the typed URL.
-        strListName = strTempURL
+        strListName = strSavedListName
 
         If objSharePoint.ServerPath <> "" Then
             ' The box now shows only the site part, so a pasted list link turns into its site URL.
             ' This is the value saved to the recent list and compared during preselection.
-            txtSiteURL.Text = strSiteURL
+            cboSiteURL.Text = strSiteURL
             If objSharePoint.ConnectWebs(False) Then
                 ' Without sub-sites the tree gets one web: the typed site itself, keyed by its URL
                 ' without the end slash.
@@ -160,8 +156,8 @@ PROC_ERR:
 
                     If objWebNamesAndURLs.Count > 0 Then
                         'Save this URL if it is not saved yet
-                        If saveURLsToRegistry(Trim(txtSiteURL.Text)) = True Then
-                            txtSiteURL.Items.Add(LCase(Trim(txtSiteURL.Text)))
+                        If saveURLsToRegistry(Trim(cboSiteURL.Text)) = True Then
+                            cboSiteURL.Items.Add(LCase(Trim(cboSiteURL.Text)))
                         End If
                         ' Tell the user we are retrieving the sites and lists
                         lblWarning.Text = "Please wait... retrieving sites and lists"
@@ -238,7 +234,7 @@ PROC_ERR:
 
                                             strSiteURL = GetSiteURLAndListName(objList.sURL)
 
-                                            If LCase(fncClearEndSlash(Trim(txtSiteURL.Text))) = LCase(fncClearEndSlash(strSiteURL)) Then
+                                            If LCase(fncClearEndSlash(Trim(cboSiteURL.Text))) = LCase(fncClearEndSlash(strSiteURL)) Then
                                                 If LCase(objList.sName) = LCase(strListName) Then
                                                     tvSites.SelectedNode = objListNode
                                                     ' Setting SelectedNode raises AfterSelect, not
@@ -323,19 +319,19 @@ PROC_ERR:
         If blnSelectSettingsList = False Then  'Standard use
             If blnLoadSavedListSettings Then
                 '  And it usually loads the saved SharePoint URL (unless someone selects a different one from the dropdown)
-                txtSiteURL.Text = objSelectedConfigureList.ListSiteURL
+                cboSiteURL.Text = objSelectedConfigureList.ListSiteURL
                 ' and List Name from our actual office document
                 strListName = objSelectedConfigureList.ListName ' Set the proper listname
                 SelectedListGUID = objSelectedConfigureList.ListGUID
-                If Trim(txtSiteURL.Text) = "" Then
-                    txtSiteURL.Text = objSelectedConfigureList.ListSiteURL
+                If Trim(cboSiteURL.Text) = "" Then
+                    cboSiteURL.Text = objSelectedConfigureList.ListSiteURL
                 End If
             End If
         Else  'Selecting the settings list
             ' In settings mode the caller passes the site URL and list name in through the
             ' Selected fields. They are cleared so nothing counts as chosen until the user picks
             ' or the list is preselected.
-            txtSiteURL.Text = SelectedSiteURL
+            cboSiteURL.Text = SelectedSiteURL
             strListName = SelectedListName
             SelectedListGUID = ""
             SelectedSiteURL = ""
@@ -344,10 +340,10 @@ PROC_ERR:
         ' Load out our URLs
         LoadURLsFromRegistry()
         ' Runs synchronously during Load, so the tree is filled before the dialog first appears.
-        If Trim(txtSiteURL.Text) <> "" Then
-            RetreiveSharePointList(False)
+        If Trim(cboSiteURL.Text) <> "" Then
+            RetrieveSharePointList(False)
         Else
-            RetreiveSharePointList(True)
+            RetrieveSharePointList(True)
         End If
 
 PROC_EXIT:
@@ -358,7 +354,7 @@ PROC_ERR:
         GoTo PROC_EXIT
 
     End Sub
-    Private Sub NodeClick(ByVal e As TreeNode)
+    Private Sub NodeClick(ByVal objNode As TreeNode)
 
         On Error Resume Next
 
@@ -366,11 +362,11 @@ PROC_ERR:
 
         ' Site nodes carry a URL in Tag, list nodes a GUID starting with "{". A Tag of Nothing
         ' counts as a site.
-        If (Strings.Left(e.Tag, 1) <> "{") Then
+        If (Strings.Left(objNode.Tag, 1) <> "{") Then
             ' In manager mode a site click picks that site's settings list by name. The GUID stays
             ' blank, and SelectList accepts that because it checks only the name and URL.
             If blnManagerMode = True Then
-                SelectedSiteURL = e.Tag
+                SelectedSiteURL = objNode.Tag
                 SelectedListName = "TeamPublisherSettings"
                 SelectedListGUID = "" 'GUID not relevant if it's this list
             Else
@@ -379,15 +375,15 @@ PROC_ERR:
                 SelectedSiteURL = ""
                 SelectedListGUID = ""
             End If
-            e.SelectedImageKey = "site"
+            objNode.SelectedImageKey = "site"
         Else
 
-            SelectedListName = e.Text
-            strParentSiteURL = e.Parent.Tag
+            SelectedListName = objNode.Text
+            strParentSiteURL = objNode.Parent.Tag
             ' A blank parent Tag keeps the previous site URL.
             If strParentSiteURL <> "" Then SelectedSiteURL = strParentSiteURL
-            SelectedListGUID = e.Tag
-            e.SelectedImageKey = "selected"
+            SelectedListGUID = objNode.Tag
+            objNode.SelectedImageKey = "selected"
 
         End If
         Err.Clear()
@@ -415,25 +411,25 @@ PROC_ERR:
 
         On Error GoTo PROC_ERR
 
-        Dim longPosL As Integer
-        Dim longPosF As Integer
-        Dim longPosP As Integer
-        Dim longPosS As Integer
-        Dim longPos As Integer
+        Dim intPosL As Integer
+        Dim intPosF As Integer
+        Dim intPosP As Integer
+        Dim intPosS As Integer
+        Dim intPos As Integer
         Dim strTemp As String
 
-        longPosL = InStr(LCase(strRawURL), "/lists/")
-        If longPosL > 0 Then
-            strTemp = Strings.Left(strRawURL, longPosL)  'Grab the raw URL minus list details
-            longPos = InStr(longPosL + 7, strRawURL, "/")
+        intPosL = InStr(LCase(strRawURL), "/lists/")
+        If intPosL > 0 Then
+            strTemp = Strings.Left(strRawURL, intPosL)  'Grab the raw URL minus list details
+            intPos = InStr(intPosL + 7, strRawURL, "/")
             ' A URL ending in the list name, such as ".../lists/Tasks", has no closing slash. One
             ' is appended so the Mid length comes out positive.
-            If longPos = 0 Then
+            If intPos = 0 Then
                 strRawURL = strRawURL & "/"
-                longPos = InStr(longPosL + 7, strRawURL, "/")
+                intPos = InStr(intPosL + 7, strRawURL, "/")
             End If
             'Research for the next slash
-            strListName = Mid(strRawURL, longPosL + 7, longPos - (longPosL + 7))
+            strListName = Mid(strRawURL, intPosL + 7, intPos - (intPosL + 7))
             ' Only "%20" is decoded; other escapes stay in the name.
             strListName = Replace(strListName, "%20", " ")
             GetSiteURLAndListName = strTemp
@@ -441,20 +437,20 @@ PROC_ERR:
             Exit Function
         End If
 
-        longPosP = InStr(LCase(strRawURL), "/_layouts/") 'Try to grab up a page too in case this is a web part page
-        If longPosP > 0 Then
-            strTemp = Strings.Left(strRawURL, longPosP)  'Got the actual URL user wants
+        intPosP = InStr(LCase(strRawURL), "/_layouts/") 'Try to grab up a page too in case this is a web part page
+        If intPosP > 0 Then
+            strTemp = Strings.Left(strRawURL, intPosP)  'Got the actual URL user wants
             GetSiteURLAndListName = strTemp
             Exit Function
 
         End If
 
-        longPosF = InStr(LCase(strRawURL), "/forms/") 'Try to grab up a page too in case this is a web part page
-        If longPosF > 0 Then
-            strTemp = Strings.Left(strRawURL, longPosF - 1)
-            longPos = InStrRev(strTemp, "/")
+        intPosF = InStr(LCase(strRawURL), "/forms/") 'Try to grab up a page too in case this is a web part page
+        If intPosF > 0 Then
+            strTemp = Strings.Left(strRawURL, intPosF - 1)
+            intPos = InStrRev(strTemp, "/")
 
-            strTemp = Strings.Left(strRawURL, longPos)  'Got the actual URL user wants
+            strTemp = Strings.Left(strRawURL, intPos)  'Got the actual URL user wants
             GetSiteURLAndListName = strTemp
             Exit Function
 
@@ -462,13 +458,13 @@ PROC_ERR:
 
         ' For a page such as ".../site/default.aspx", everything after the last slash is cut and
         ' the trailing slash is kept.
-        longPosS = InStrRev(LCase(strRawURL), ".aspx")
+        intPosS = InStrRev(LCase(strRawURL), ".aspx")
 
-        If longPosS > 0 Then
+        If intPosS > 0 Then
 
-            longPosS = InStrRev(LCase(strRawURL), "/")
-            If longPosS > 0 Then
-                strTemp = Strings.Left(strRawURL, longPosS)
+            intPosS = InStrRev(LCase(strRawURL), "/")
+            If intPosS > 0 Then
+                strTemp = Strings.Left(strRawURL, intPosS)
                 GetSiteURLAndListName = strTemp
                 Exit Function
             End If
@@ -513,7 +509,7 @@ PROC_ERR:
         tmrRetrieve.Enabled = False
 
         blnRetrieving = True
-        RetreiveSharePointList()
+        RetrieveSharePointList()
 
         lblWait.Visible = False
         pb.Visible = False
@@ -533,23 +529,23 @@ PROC_ERR:
 
         On Error GoTo PROC_ERR
 
-        Dim strCommaSeparatedURLs As String
+        Dim strURLsList As String
         Dim arr As Object
         Dim arrValue As Object
 
         ' A failed registry read leaves the string empty and the recent list blank.
         On Error Resume Next
-        strCommaSeparatedURLs = ReadSettingFromRegistry("", "URLsList", "")
+        strURLsList = ReadSettingFromRegistry("", "URLsList", "")
         Err.Clear()
         On Error GoTo PROC_ERR
 
-        If strCommaSeparatedURLs <> "" Then
+        If strURLsList <> "" Then
             ' Entries are separated by vbNewLine. Blank entries are skipped and items are
             ' lowercased.
-            arr = Split(strCommaSeparatedURLs, vbNewLine)
+            arr = Split(strURLsList, vbNewLine)
             For Each arrValue In arr
                 If CStr(arrValue) <> "" Then
-                    txtSiteURL.Items.Add(LCase(CStr(arrValue)))
+                    cboSiteURL.Items.Add(LCase(CStr(arrValue)))
                 End If
             Next
         End If
@@ -568,19 +564,19 @@ PROC_ERR:
         On Error GoTo PROC_ERR
 
         Dim blnCanAppend As Boolean
-        Dim strCommaSeparatedURLs As String
+        Dim strURLsList As String
         Dim arr As Object
         Dim arrValue As Object
 
         On Error Resume Next
-        strCommaSeparatedURLs = ReadSettingFromRegistry("", "URLsList", "")
+        strURLsList = ReadSettingFromRegistry("", "URLsList", "")
         Err.Clear()
         On Error GoTo PROC_ERR
 
         blnCanAppend = True
 
-        arr = Split(strCommaSeparatedURLs, vbNewLine)
-        If strCommaSeparatedURLs <> "" Then
+        arr = Split(strURLsList, vbNewLine)
+        If strURLsList <> "" Then
             For Each arrValue In arr
                 If arrValue <> "" Then
                     If (LCase(arrValue) = LCase(strURL) Or LCase(arrValue) = LCase(strURL) & "/" Or LCase(arrValue) & "/" = LCase(strURL)) Then
@@ -600,31 +596,31 @@ PROC_ERR:
 
 
             i = 0
-            strCommaSeparatedURLs = ""
+            strURLsList = ""
 
             For Each arrValue In arr
                 If arrValue <> "" Then
                     'Drop the oldest entries once the list is full
                     If i < 19 Then
-                        If strCommaSeparatedURLs = "" Then
-                            strCommaSeparatedURLs = LCase(arrValue)
+                        If strURLsList = "" Then
+                            strURLsList = LCase(arrValue)
                         Else
-                            strCommaSeparatedURLs = strCommaSeparatedURLs & vbNewLine & LCase(arrValue)
+                            strURLsList = strURLsList & vbNewLine & LCase(arrValue)
                         End If
                         i = i + 1
                     End If
                 End If
             Next
 
-            If strCommaSeparatedURLs = "" Then
-                strCommaSeparatedURLs = LCase(strURL)
+            If strURLsList = "" Then
+                strURLsList = LCase(strURL)
             Else
-                strCommaSeparatedURLs = LCase(strURL) & vbNewLine & strCommaSeparatedURLs
+                strURLsList = LCase(strURL) & vbNewLine & strURLsList
             End If
 
             On Error Resume Next
             ' Write failures are ignored.
-            WriteSettingToRegistry("", "URLsList", strCommaSeparatedURLs)
+            WriteSettingToRegistry("", "URLsList", strURLsList)
             Err.Clear()
             On Error GoTo PROC_ERR
 
@@ -639,14 +635,14 @@ PROC_ERR:
         GoTo PROC_EXIT
 
     End Function
-    Private Sub txtSiteURL_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSiteURL.KeyUp
+    Private Sub cboSiteURL_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboSiteURL.KeyUp
         If e.KeyCode = Keys.Enter Then
             ShowAllSharePointLists()
         End If
     End Sub
 
 
-    Private Sub txtSiteURL_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSiteURL.SelectedIndexChanged
+    Private Sub cboSiteURL_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboSiteURL.SelectedIndexChanged
         ShowAllSharePointLists()
     End Sub
 
