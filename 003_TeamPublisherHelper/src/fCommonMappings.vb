@@ -678,7 +678,7 @@ ErrorHandler1:
 
         ' Only this sentinel entry starts field creation. Any other combo choice is left as
         ' selected.
-        If CStr(objOutlookField) = "[NEW LIST FIELD]" Then
+        If CStr(objOutlookField) = CONST_NEW_FIELD Then
             Dim strFieldName As String
 
             ' TopMost is dropped so the InputBox can appear in front of this dialog, and then
@@ -1150,11 +1150,11 @@ ErrHandler:
                                 With objOutlookField
                                     .FieldName = objItemProperty.Name
 
-                                    ' Of Outlook's internal properties, only date fields are kept
-                                    ' (type 5, olDateTime). blnNextField drops all the others.
+                                    ' Of Outlook's internal properties, only date fields are kept.
+                                    ' blnNextField drops all the others.
                                     If objItemProperty.Type = Outlook.OlUserPropertyType.olOutlookInternal Then
                                         If IsDateFieldOutlookInternal(objItemProperty.Name) Then
-                                            .FieldType = 5
+                                            .FieldType = cOutlookField.TypeConstants.DateInternal
                                         Else
                                             blnNextField = True
                                             .FieldType = objItemProperty.Type
@@ -1162,10 +1162,9 @@ ErrHandler:
 
                                     Else
                                         If Me.IsChoiceDataType(objItemProperty.Name) = True Then
-                                            ' 2000000 here, and 1000000 for the body fields, are
-                                            ' the code's own type codes, distinct from Outlook's
-                                            ' property type numbers.
-                                            .FieldType = 2000000
+                                            ' Choice is one of the code's own type codes, not an
+                                            ' Outlook property type.
+                                            .FieldType = cOutlookField.TypeConstants.Choice
                                         Else
                                             .FieldType = objItemProperty.Type
 
@@ -1304,7 +1303,7 @@ ErrHandler:
         objOutlookField = New cOutlookField
         With objOutlookField
             .FieldName = "Body"
-            .FieldType = 1000000
+            .FieldType = cOutlookField.TypeConstants.MultiLineText
             .UserDefined = False
             .SharePointField = ""
         End With
@@ -1315,7 +1314,7 @@ ErrHandler:
             objOutlookField = New cOutlookField
             With objOutlookField
                 .FieldName = "HTMLBody"
-                .FieldType = 1000000
+                .FieldType = cOutlookField.TypeConstants.MultiLineText
                 .UserDefined = False
                 .SharePointField = ""
             End With

@@ -177,7 +177,7 @@ L0:
             Next I
 
             If Not blnReload Then
-                FPS.BackColorStyle = 3
+                FPS.BackColorStyle = FPUSpreadADO.BackColorStyleConstants.BackColorStyleOverVertGridOnly
                 LockCells(1, 2, 1, FPS.MaxRows, True)
 
                 Call ApplySelectedMapping(ConfigureListSetting.Mappings, blnCopyMappingsMessage)
@@ -251,7 +251,7 @@ L0:
         'mapping FP spread
         With Me.FPS
             .FontName = "Tahoma"
-            .UnitType = 2
+            .UnitType = FPUSpreadADO.UnitTypeConstants.UnitTypeTwips
 
             .MaxCols = 4
             ' Row 0 is the header row. Columns are 1 Outlook Field, 2 Data Type, 3 User Defined
@@ -263,17 +263,17 @@ L0:
             .SetText(2, 0, "Data Type")
 
             .Col = 2
-            .TypeHAlign = 2
+            .TypeHAlign = FPUSpreadADO.TypeHAlignConstants.TypeHAlignCenter
 
             .SetText(3, 0, "User Defined Field")
             .Col = 3
-            .TypeHAlign = 2
+            .TypeHAlign = FPUSpreadADO.TypeHAlignConstants.TypeHAlignCenter
 
             .SetText(4, 0, "SharePoint Field")
             .Col = 4
             ' Column 4 is a combo cell so each row can get its own list of SharePoint fields.
-            .CellType = 8
-            .UserColAction = 1
+            .CellType = FPUSpreadADO.CellTypeConstants.CellTypeComboBox
+            .UserColAction = FPUSpreadADO.UserColActionConstants.UserColActionSort
         End With
 
         Exit Sub
@@ -702,7 +702,7 @@ L1:
 
         ' "[NEW LIST FIELD]" is a special entry in the combo. Choosing it asks for a name and adds
         ' a column to the list instead of mapping to an existing one.
-        If CStr(vTmp) = "[NEW LIST FIELD]" Then
+        If CStr(vTmp) = CONST_NEW_FIELD Then
             ' TopMost is dropped so the InputBox can appear above this form.
             Me.TopMost = False
 
@@ -1344,7 +1344,7 @@ L0:
                         'sort grid fields
                         Call SortCol(1)
 
-                        FPS.BackColorStyle = 3
+                        FPS.BackColorStyle = FPUSpreadADO.BackColorStyleConstants.BackColorStyleOverVertGridOnly
 
                         'colour user defined fields
                         With Me.FPS
@@ -1435,7 +1435,7 @@ L0:
     Public Sub SortCol(ByVal Col As Long)
         On Error GoTo L0
         With Me.FPS
-            .Sort(1, 1, .MaxCols, .DataRowCnt, 0, Col, 1)
+            .Sort(1, 1, .MaxCols, .DataRowCnt, FPUSpreadADO.SortByConstants.SortByRow, Col, 1)
         End With
         Exit Sub
 L0:

@@ -1,5 +1,5 @@
 ' Stand-in for the FarPoint Spread type library FPUSpreadADO: only the constants that
-' fMappings and fCommonMappings name (fMappings passes the same numbers as literals).
+' fMappings and fCommonMappings name.
 
 Namespace FPUSpreadADO
 
