@@ -14,10 +14,9 @@ Public Class fCommonMappings
     Public tCaseListName As String
     Public tCaseListGUID As String
     ''' <summary>
-    ''' Despite its name, this is used as a column index: column 4, the SharePoint Field combo
-    ''' column.
+    ''' The column number of the SharePoint Field combo column.
     ''' </summary>
-    Private Const SS_BDM_CURRENT_ROW = 4
+    Private Const SHAREPOINT_FIELD_COLUMN = 4
     Private objFolder As Outlook.MAPIFolder
 
 #End Region
@@ -32,7 +31,7 @@ Public Class fCommonMappings
             With FPS
                 objItemData = Nothing
                 objItemData = ""
-                .SetText(SS_BDM_CURRENT_ROW, intcount, objItemData)
+                .SetText(SHAREPOINT_FIELD_COLUMN, intcount, objItemData)
             End With
         Next
         Exit Sub
@@ -130,7 +129,7 @@ ErrHandler:
                 With FPS
                     ' Cell-type properties apply to the current Col/Row, so both must be set
                     ' before TypeComboBoxList.
-                    .Col = 4
+                    .Col = SHAREPOINT_FIELD_COLUMN
                     .Row = intCount
                     Dim objList, objType As Object
                     objList = Nothing
@@ -186,7 +185,7 @@ ErrHandler:
                         strSPFieldCaption = objSPField.Caption
                         ' The caption is shown because the combo lists captions. cmdSave converts
                         ' it back with GetSharePointFieldName.
-                        FPS.SetText(4, lngCount, strSPFieldCaption)
+                        FPS.SetText(SHAREPOINT_FIELD_COLUMN, lngCount, strSPFieldCaption)
                     End If
 
                 End If
@@ -228,8 +227,8 @@ ErrHandler:
 
             .TypeHAlign = FPUSpreadADO.TypeHAlignConstants.TypeHAlignCenter
 
-            .SetText(4, 0, "SharePoint Field")
-            .Col = 4
+            .SetText(SHAREPOINT_FIELD_COLUMN, 0, "SharePoint Field")
+            .Col = SHAREPOINT_FIELD_COLUMN
             .CellType = FPUSpreadADO.CellTypeConstants.CellTypeComboBox
             ' Column headers can be clicked to sort.
             .UserColAction = FPUSpreadADO.UserColActionConstants.UserColActionSort
@@ -360,7 +359,7 @@ SubErrHandler:
             Dim strSharePointFieldName As String
             Dim objSPField As Object = Nothing
 
-            FPS.GetText(4, lngCount, objSPField)
+            FPS.GetText(SHAREPOINT_FIELD_COLUMN, lngCount, objSPField)
 
             If Trim(objSPField) <> "" Then
                 Dim strOutlookField As Object = Nothing
@@ -516,7 +515,7 @@ ErrHandler:
 
 
             objSPFieldName = Nothing
-            FPS.GetText(4, lngCount, objSPFieldName)
+            FPS.GetText(SHAREPOINT_FIELD_COLUMN, lngCount, objSPFieldName)
             objDataType = Nothing
             FPS.GetText(2, lngCount, objDataType)
             If Trim(objSPFieldName) <> "" Then
@@ -1076,7 +1075,7 @@ ErrHandler:
             .ColWidth(1) = FPS.Width / 8 * Screen.PrimaryScreen.BitsPerPixel
             .ColWidth(2) = FPS.Width / 12 * Screen.PrimaryScreen.BitsPerPixel
             .ColWidth(3) = FPS.Width / 12 * Screen.PrimaryScreen.BitsPerPixel
-            .ColWidth(4) = FPS.Width / 8 * Screen.PrimaryScreen.BitsPerPixel
+            .ColWidth(SHAREPOINT_FIELD_COLUMN) = FPS.Width / 8 * Screen.PrimaryScreen.BitsPerPixel
         End With
 
         Err.Clear()

@@ -14,9 +14,9 @@ Public Class fMappings
     Public tCaseListGUID As String
 
     ''' <summary>
-    ''' Used as the column number of the SharePoint Field column (4).
+    ''' The column number of the SharePoint Field column.
     ''' </summary>
-    Const SS_BDM_CURRENT_ROW As Integer = 4
+    Const SHAREPOINT_FIELD_COLUMN As Integer = 4
     Private objFolder As outlook.MAPIFolder
     ''' <summary>
     ''' While True, LoadFields and ApplyMappings return at once and cboPostMail_SelectedIndexChanged
@@ -42,7 +42,7 @@ Public Class fMappings
                 vTemp = Nothing
                 vTemp = ""
 
-                .SetText(SS_BDM_CURRENT_ROW, I, vTemp)
+                .SetText(SHAREPOINT_FIELD_COLUMN, I, vTemp)
             End With
 
         Next I
@@ -160,7 +160,7 @@ L0:
             For I = 1 To FPS.DataRowCnt
                 With Me.FPS
                     ' Col and Row pick the cell that the TypeComboBoxList below is applied to.
-                    .Col = 4
+                    .Col = SHAREPOINT_FIELD_COLUMN
                     .Row = I
                 End With
 
@@ -221,7 +221,7 @@ L0:
                         ' still exists in the list.
                         vTemp1 = objField.Caption
 
-                        Me.FPS.SetText(4, I, vTemp1)
+                        Me.FPS.SetText(SHAREPOINT_FIELD_COLUMN, I, vTemp1)
                     End If
                 End If
             Next I
@@ -269,8 +269,8 @@ L0:
             .Col = 3
             .TypeHAlign = FPUSpreadADO.TypeHAlignConstants.TypeHAlignCenter
 
-            .SetText(4, 0, "SharePoint Field")
-            .Col = 4
+            .SetText(SHAREPOINT_FIELD_COLUMN, 0, "SharePoint Field")
+            .Col = SHAREPOINT_FIELD_COLUMN
             ' Column 4 is a combo cell so each row can get its own list of SharePoint fields.
             .CellType = FPUSpreadADO.CellTypeConstants.CellTypeComboBox
             .UserColAction = FPUSpreadADO.UserColActionConstants.UserColActionSort
@@ -292,7 +292,7 @@ L0:
             .set_ColWidth(1, Me.FPS.Width / 8 * Screen.PrimaryScreen.BitsPerPixel)
             .set_ColWidth(2, Me.FPS.Width / 12 * Screen.PrimaryScreen.BitsPerPixel)
             .set_ColWidth(3, Me.FPS.Width / 12 * Screen.PrimaryScreen.BitsPerPixel)
-            .set_ColWidth(4, Me.FPS.Width / 8 * Screen.PrimaryScreen.BitsPerPixel)
+            .set_ColWidth(SHAREPOINT_FIELD_COLUMN, Me.FPS.Width / 8 * Screen.PrimaryScreen.BitsPerPixel)
         End With
         Err.Clear()
         Exit Sub
@@ -428,7 +428,7 @@ L0:
         For I = 1 To (Me.FPS.DataRowCnt)
 
             vTmp = Nothing
-            Me.FPS.GetText(4, I, vTmp)
+            Me.FPS.GetText(SHAREPOINT_FIELD_COLUMN, I, vTmp)
 
             If Trim(vTmp) <> "" Then
                 vTmp1 = Nothing
@@ -531,7 +531,7 @@ L0:
         For I = 1 To (Me.FPS.DataRowCnt)
 
             vTmpSP = Nothing
-            Me.FPS.GetText(4, I, vTmpSP)
+            Me.FPS.GetText(SHAREPOINT_FIELD_COLUMN, I, vTmpSP)
 
             vTmpOA = Nothing
             Me.FPS.GetText(2, I, vTmpOA)
