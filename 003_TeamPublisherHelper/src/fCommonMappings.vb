@@ -46,10 +46,9 @@ ErrHandler:
     ''' Returns False when the connection fails or the list has no fields.
     ''' </summary>
     Private Function LoadSPList(ByVal strURL As String, ByVal strListName As String, ByVal strListGUID As String, Optional ByVal blnReload As Boolean = False) As Boolean
-        Dim objCurrentList As cSharePointField
+        Dim objSharePointField As cSharePointField
         Dim dicListFields As New Generic.Dictionary(Of String, Xml.XmlNode)
         Dim objField As Xml.XmlNode
-        Dim objItem As Object
         Dim strListSelect As String
         Dim blnConnect As Boolean = True
 
@@ -81,15 +80,15 @@ ErrHandler:
             objListFields = New cSharePointFields
             For Each objField In dicListFields.Values
 
-                objCurrentList = New cSharePointField
-                objCurrentList.FromXML(objField)
-                If objCurrentList.Hidden = False And objCurrentList.bReadOnly = False Then
-                    If objCurrentList.Caption <> "" Then
-                        If objCurrentList.Name <> "ContentType" And objCurrentList.Caption <> "Version" And _
-                            objCurrentList.FieldType <> "Computed" And objCurrentList.FieldType <> "Calculated" Then
+                objSharePointField = New cSharePointField
+                objSharePointField.FromXML(objField)
+                If objSharePointField.Hidden = False And objSharePointField.bReadOnly = False Then
+                    If objSharePointField.Caption <> "" Then
+                        If objSharePointField.Name <> "ContentType" And objSharePointField.Caption <> "Version" And _
+                            objSharePointField.FieldType <> "Computed" And objSharePointField.FieldType <> "Calculated" Then
                             ' When two fields share an internal Name, the first one wins.
-                            If Not objListFields.dicList.ContainsKey(objCurrentList.Name) Then
-                                objListFields.dicList.Add(objCurrentList.Name, objCurrentList)
+                            If Not objListFields.dicList.ContainsKey(objSharePointField.Name) Then
+                                objListFields.dicList.Add(objSharePointField.Name, objSharePointField)
                             End If
                         End If
                     End If
@@ -108,8 +107,7 @@ ErrHandler:
 
         dicListFields.Clear()
         dicListFields = Nothing
-        objItem = Nothing
-        objCurrentList = Nothing
+        objSharePointField = Nothing
         Exit Function
 ErrHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "LoadSPList")
@@ -125,21 +123,21 @@ ErrHandler:
 
         If objListFields.dicList.Count > 0 Then
 
-            For intCount As Long = 1 To FPS.DataRowCnt
+            For lngCount As Long = 1 To FPS.DataRowCnt
                 With FPS
                     ' Cell-type properties apply to the current Col/Row, so both must be set
                     ' before TypeComboBoxList.
                     .Col = SHAREPOINT_FIELD_COLUMN
-                    .Row = intCount
-                    Dim objList, objType As Object
-                    objList = Nothing
-                    objType = Nothing
-                    FPS.GetText(1, intCount, objType)
-                    If FPS.GetText(2, intCount, objList) Then
+                    .Row = lngCount
+                    Dim objDataType, objOutlookField As Object
+                    objDataType = Nothing
+                    objOutlookField = Nothing
+                    FPS.GetText(1, lngCount, objOutlookField)
+                    If FPS.GetText(2, lngCount, objDataType) Then
                         ' ToDropDownList receives the Data Type text from column 2 first and the
                         ' Outlook field name from column 1 second. Rows where reading column 2
                         ' fails keep their previous list.
-                        .TypeComboBoxList = objListFields.ToDropDownList(objList, objType)
+                        .TypeComboBoxList = objListFields.ToDropDownList(objDataType, objOutlookField)
                     End If
 
                 End With
@@ -170,22 +168,21 @@ ErrHandler:
         Dim objMapping As cMapping
         Dim lngCount As Long
         Dim objSPField As cSharePointField
-        Dim objOutlookFieldText, strSPFieldCaption, objText As Object
+        Dim objOutlookFieldText As Object
         For Each objMapping In objMappings.dicList.Values
 
             For lngCount = 1 To FPS.DataRowCnt
 
-                objText = Nothing
-                FPS.GetText(1, lngCount, objText)
+                objOutlookFieldText = Nothing
+                FPS.GetText(1, lngCount, objOutlookFieldText)
 
-                If LCase(objText) = LCase(objMapping.OutlookField) Then
+                If LCase(objOutlookFieldText) = LCase(objMapping.OutlookField) Then
                     If objListFields.dicList.ContainsKey(objMapping.SharePointField) Then
                         objSPField = objListFields.dicList(objMapping.SharePointField)
 
-                        strSPFieldCaption = objSPField.Caption
                         ' The caption is shown because the combo lists captions. cmdSave converts
                         ' it back with GetSharePointFieldName.
-                        FPS.SetText(SHAREPOINT_FIELD_COLUMN, lngCount, strSPFieldCaption)
+                        FPS.SetText(SHAREPOINT_FIELD_COLUMN, lngCount, objSPField.Caption)
                     End If
 
                 End If
@@ -207,15 +204,11 @@ ErrHandler:
     Private Sub subSetupGrid()
         On Error GoTo ErrHandler
 
-        Dim strHeader As String
-
-        strHeader = "Outlook Field"
-
         With FPS
             .FontName = "Tahoma"
             .UnitType = FPUSpreadADO.UnitTypeConstants.UnitTypeTwips
             .MaxCols = 4
-            .SetText(1, 0, CObj(strHeader))
+            .SetText(1, 0, "Outlook Field")
             .Col = 1
 
             .SetText(2, 0, "Data Type")
@@ -274,14 +267,14 @@ ErrHandler:
     ''' after an error.
     ''' </summary>
     Function LoadLookUpSharePointField(ByVal strReportID As String, ByVal strName As String, ByVal strvalue As String) As String
-        Dim strXMLReturn As String = ""
+        Dim strXML As String = ""
         Dim blnConnect As Boolean = True
         Dim strCaseListSelect As String
-        Dim strCaseListSiteURL As String
+        Dim strCaseListGUID As String
         Dim strCaseListName As String
         Dim objAttribute As Xml.XmlAttribute
-        Dim objItem, objNode As Xml.XmlNode
-        Dim strSPMatchKey As String = ""
+        Dim objNode As Xml.XmlNode
+        Dim strOWSID As String = ""
 
         objSharePoint = New cSharePointConnection
         Call AssignSharePointPathAndName(objSharePoint)
@@ -293,9 +286,9 @@ ErrHandler:
 
 
         strCaseListName = objSharePoint.ListName
-        strCaseListSiteURL = objSharePoint.ListGUID
-        If strCaseListSiteURL <> "" Then
-            strCaseListSelect = strCaseListSiteURL
+        strCaseListGUID = objSharePoint.ListGUID
+        If strCaseListGUID <> "" Then
+            strCaseListSelect = strCaseListGUID
         Else
             strCaseListSelect = strCaseListName
         End If
@@ -303,17 +296,17 @@ ErrHandler:
         On Error GoTo SubErrHandler
         If Not (objSharePoint Is Nothing) Then
 
-            strXMLReturn = "<Method ID='1' Cmd='Update'>"
-            strXMLReturn = strXMLReturn & "<Field Name='ID'>" & System.Security.SecurityElement.Escape(strReportID) & "</Field>"
-            strXMLReturn = strXMLReturn & "<Field Name ='" & System.Security.SecurityElement.Escape(strName) & "' Type='Lookup'>" & System.Security.SecurityElement.Escape(strvalue) & "</Field>"
-            strXMLReturn = strXMLReturn & "</Method>"
+            strXML = "<Method ID='1' Cmd='Update'>"
+            strXML = strXML & "<Field Name='ID'>" & System.Security.SecurityElement.Escape(strReportID) & "</Field>"
+            strXML = strXML & "<Field Name ='" & System.Security.SecurityElement.Escape(strName) & "' Type='Lookup'>" & System.Security.SecurityElement.Escape(strvalue) & "</Field>"
+            strXML = strXML & "</Method>"
 
             ' SecurityElement.Escape has already turned every apostrophe inside a value into
             ' &apos;, so this Replace only swaps the attribute quotes. For example, O'Neil stays
             ' O&apos;Neil and is not broken.
-            strXMLReturn = Replace(strXMLReturn, "'", """")
+            strXML = Replace(strXML, "'", """")
 
-            objNode = objSharePoint.UpdateListItems(strXMLReturn)
+            objNode = objSharePoint.UpdateListItems(strXML)
 
             If Not (objNode Is Nothing) Then
                 If objNode.HasChildNodes Then
@@ -322,7 +315,7 @@ ErrHandler:
                         ' reply.
                         For Each objAttribute In objNode.FirstChild.ChildNodes(1).Attributes
                             If objAttribute.Name = "ows_ID" Then
-                                strSPMatchKey = objAttribute.Value
+                                strOWSID = objAttribute.Value
                                 Exit For
                             End If
                         Next
@@ -331,14 +324,14 @@ ErrHandler:
 
             End If
 
-            LoadLookUpSharePointField = strSPMatchKey
+            LoadLookUpSharePointField = strOWSID
         End If
 
         objNode = Nothing
         objAttribute = Nothing
         Exit Function
 SubErrHandler:
-        subGlobalErrorHandler(Err.Description & vbNewLine & vbNewLine & strXMLReturn, Err.Number, Erl, "modSharePoint.LoadLookUpSharePointField")
+        subGlobalErrorHandler(Err.Description & vbNewLine & vbNewLine & strXML, Err.Number, Erl, "modSharePoint.LoadLookUpSharePointField")
         Exit Function
     End Function
 
@@ -356,19 +349,17 @@ SubErrHandler:
         Dim objMapping As cMapping
 
         For lngCount = 1 To FPS.DataRowCnt
-            Dim strSharePointFieldName As String
             Dim objSPField As Object = Nothing
 
             FPS.GetText(SHAREPOINT_FIELD_COLUMN, lngCount, objSPField)
 
             If Trim(objSPField) <> "" Then
-                Dim strOutlookField As Object = Nothing
-                FPS.GetText(1, lngCount, strOutlookField)
+                Dim objOutlookField As Object = Nothing
+                FPS.GetText(1, lngCount, objOutlookField)
                 objMapping = New cMapping
                 With objMapping
-                    .OutlookField = Trim(strOutlookField)
-                    strSharePointFieldName = objListFields.GetSharePointFieldName(Trim(objSPField))
-                    .SharePointField = strSharePointFieldName
+                    .OutlookField = Trim(objOutlookField)
+                    .SharePointField = objListFields.GetSharePointFieldName(Trim(objSPField))
 
                 End With
 
@@ -627,47 +618,45 @@ SubErrHandler:
 
     Private Function DuplicateFields(ByVal objMappings As cMappings) As String
 
-        On Error GoTo ErrorHandler1
-        Dim objOutlookField As cMapping
-        Dim objFields As cMapping
-        Dim blnRetainLast, blnIsNoteType As Boolean
-        Dim strFields As String = ""
+        On Error GoTo ErrHandler
+        Dim objMapping1 As cMapping
+        Dim objMapping As cMapping
+        Dim blnIsNoteType As Boolean
+        Dim strMsg As String = ""
 
-        For Each objFields In objMappings.dicList.Values
+        For Each objMapping In objMappings.dicList.Values
 
             ' A True result exempts this SharePoint field from the clash check, because several
             ' Outlook fields may share a Note field.
-            blnIsNoteType = objListFields.GetDataType(objFields.SharePointField)
+            blnIsNoteType = objListFields.GetDataType(objMapping.SharePointField)
 
-            For Each objOutlookField In objMappings.dicList.Values
+            For Each objMapping1 In objMappings.dicList.Values
                 ' Every pair is compared, so n mappings cost n² checks. Only the first clash found
                 ' is reported.
-                If Not blnIsNoteType And objFields.SharePointField = objOutlookField.SharePointField And objOutlookField.OutlookField <> objFields.OutlookField Then
-                    strFields = "'" & objFields.OutlookField & "' and '" & _
-                        objOutlookField.OutlookField & "' cannot be mapped to the same SharePoint field." & vbNewLine & _
+                If Not blnIsNoteType And objMapping.SharePointField = objMapping1.SharePointField And objMapping1.OutlookField <> objMapping.OutlookField Then
+                    strMsg = "'" & objMapping.OutlookField & "' and '" & _
+                        objMapping1.OutlookField & "' cannot be mapped to the same SharePoint field." & vbNewLine & _
                         "You can map multiple Outlook fields to a single SharePoint field having a note data type (eg. description field) only!"
-                    GoTo ErrorHandler
+                    GoTo ExitHandler
                 End If
             Next
 
         Next
-' Reached both by the early GoTo on the first clash and by normal completion. The result is ""
-' only when no pair clashed. After an error the result is Nothing, which VB compares equal to "",
-' so the caller treats that as no duplicates.
-ErrorHandler:
-        DuplicateFields = strFields
+' The result is "" only when no pair clashed. After an error the result is Nothing, which VB
+' compares equal to "", so the caller treats that as no duplicates.
+ExitHandler:
+        DuplicateFields = strMsg
         Exit Function
-ErrorHandler1:
+ErrHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmMapping.DuplicateFields")
     End Function
 
     Private Sub FPS_ComboSelChange(ByVal sender As System.Object, ByVal e As AxFPUSpreadADO._DSpreadEvents_ComboSelChangeEvent) Handles FPS.ComboSelChange
         On Error GoTo ErrHandler
 
-        Dim objOutlookField As Object = Nothing
-        Dim objSPField As Object
+        Dim objSPField As Object = Nothing
 
-        FPS.GetText(e.col, e.row, objOutlookField)
+        FPS.GetText(e.col, e.row, objSPField)
 
 
         Dim objDataType As Object = Nothing
@@ -677,7 +666,7 @@ ErrorHandler1:
 
         ' Only this sentinel entry starts field creation. Any other combo choice is left as
         ' selected.
-        If CStr(objOutlookField) = CONST_NEW_FIELD Then
+        If CStr(objSPField) = CONST_NEW_FIELD Then
             Dim strFieldName As String
 
             ' TopMost is dropped so the InputBox can appear in front of this dialog, and then
@@ -686,29 +675,29 @@ ErrorHandler1:
             strFieldName = InputBox("Specify a unique name for the new field!", "Field Name")
             ' An empty reply, or Cancel, clears the cell rather than leaving the sentinel text in
             ' it.
-            objOutlookField = ""
+            objSPField = ""
             Me.TopMost = True
             If strFieldName <> "" Then
-                objOutlookField = strFieldName
+                objSPField = strFieldName
                 ' The new column takes the SharePoint type equivalent to the row's Outlook data
                 ' type. If creation fails, the cell is left unchanged.
                 If AddNewFieldToSharePointList(strFieldName, strSPDataType) Then
                     ' The list is reloaded with blnReload True, so the combo lists include the new
                     ' column while existing choices are kept.
                     LoadSPList(tCaseListSiteURL, tCaseListName, tCaseListGUID, True)
-                    FPS.SetText(e.col, e.row, objOutlookField)
+                    FPS.SetText(e.col, e.row, objSPField)
                 End If
             Else
-                FPS.SetText(e.col, e.row, objOutlookField)
+                FPS.SetText(e.col, e.row, objSPField)
             End If
         End If
 
-' This is also the normal exit point, and the error path resumes here after logging.
-ErrorHandler:
+' The error path resumes here after logging.
+ExitHandler:
         Exit Sub
 ErrHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmMapping.FPS_ComboSelChange")
-        Resume ErrorHandler
+        Resume ExitHandler
     End Sub
 
 
@@ -775,10 +764,10 @@ SubErrHandler:
             ' this list, the mapping stays empty and column 4 stays blank.
             ConfigureListSetting = New cConfiguredList With {.strFormType = ConfigureListSetting.strFormType, .strMailPostType = ConfigureListSetting.strMailPostType,
                                                              .strMessageClass = ConfigureListSetting.strMessageClass, .Mappings = New cMappings}
-            Dim SelectedKey As String
-            SelectedKey = GetKeyName(tCaseListSiteURL, tCaseListName)
-            If CommonConfiguredLists.DicList.ContainsKey(SelectedKey) Then
-                ConfigureListSetting = CommonConfiguredLists.DicList(SelectedKey)
+            Dim strSelectedKey As String
+            strSelectedKey = GetKeyName(tCaseListSiteURL, tCaseListName)
+            If CommonConfiguredLists.DicList.ContainsKey(strSelectedKey) Then
+                ConfigureListSetting = CommonConfiguredLists.DicList(strSelectedKey)
 
             End If
 
@@ -819,7 +808,7 @@ ErrHandler:
         Dim strCaseListName As String
         Dim strCaseListGUID As String
         Dim strPrevSPListPath As String = ""
-        Dim blnConnectionResults As Boolean
+        Dim blnListChosen As Boolean
 
         If Trim(txtSharePointListURL.Text) <> "" Then
             strPrevSPListPath = Trim(txtSharePointListURL.Text)
@@ -843,7 +832,7 @@ ErrHandler:
             strCaseListGUID = fChooseList.SelectedListGUID
 
             If strCaseListSiteURL <> "" And strCaseListName <> "" Then
-                blnConnectionResults = True
+                blnListChosen = True
                 tCaseListSiteURL = strCaseListSiteURL
                 tCaseListName = strCaseListName
                 tCaseListGUID = strCaseListGUID
@@ -862,10 +851,10 @@ ErrHandler:
                     ConfigureListSetting = New cConfiguredList With {.strFormType = ConfigureListSetting.strFormType, .strMailPostType = ConfigureListSetting.strMailPostType,
                                                                      .strMessageClass = ConfigureListSetting.strMessageClass, .Mappings = New cMappings}
 
-                    Dim SelectedKey As String
-                    SelectedKey = GetKeyName(tCaseListSiteURL, tCaseListName)
-                    If CommonConfiguredLists.DicList.ContainsKey(SelectedKey) Then
-                        ConfigureListSetting = CommonConfiguredLists.DicList(SelectedKey)
+                    Dim strSelectedKey As String
+                    strSelectedKey = GetKeyName(tCaseListSiteURL, tCaseListName)
+                    If CommonConfiguredLists.DicList.ContainsKey(strSelectedKey) Then
+                        ConfigureListSetting = CommonConfiguredLists.DicList(strSelectedKey)
                     End If
 
                     ResetGrids()
@@ -886,7 +875,7 @@ ErrHandler:
 
             Else
 
-                blnConnectionResults = False
+                blnListChosen = False
             End If
 
             fChooseList.Close()
@@ -897,11 +886,11 @@ ErrHandler:
         Err.Clear()
 
         ' When called while the form is hidden, a successful choice then shows the dialog modally.
-        If (Me.Visible = False) And blnConnectionResults Then
+        If (Me.Visible = False) And blnListChosen Then
             Me.ShowDialog()
         End If
 
-        SelectSiteList = blnConnectionResults
+        SelectSiteList = blnListChosen
 
         Exit Function
 ErrHandler:
@@ -944,7 +933,7 @@ ErrHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "fSharePointMapping.cmdSharePointListURL_Click")
     End Sub
 
-    Private Sub fSharePointMapping_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
+    Private Sub fCommonMappings_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
 
         On Error Resume Next
         ' The 500 minimum height applies only when a list is chosen, so the collapsed 285 layout
@@ -1141,7 +1130,7 @@ ErrHandler:
 
                     ' ItemProperties is indexed from 0, unlike most Outlook collections.
                     For intCount = 0 To objItemProperties.Count - 1
-                        Dim blnNextField As Boolean = False
+                        Dim blnUnwantedField As Boolean = False
                         objItemProperty = objItemProperties(intCount)
                         If Not objItemProperty Is Nothing Then
                             If IsUnwantedFields(objItemProperty) = False Then
@@ -1150,12 +1139,12 @@ ErrHandler:
                                     .FieldName = objItemProperty.Name
 
                                     ' Of Outlook's internal properties, only date fields are kept.
-                                    ' blnNextField drops all the others.
+                                    ' blnUnwantedField drops all the others.
                                     If objItemProperty.Type = Outlook.OlUserPropertyType.olOutlookInternal Then
                                         If IsDateFieldOutlookInternal(objItemProperty.Name) Then
                                             .FieldType = cOutlookField.TypeConstants.DateInternal
                                         Else
-                                            blnNextField = True
+                                            blnUnwantedField = True
                                             .FieldType = objItemProperty.Type
                                         End If
 
@@ -1174,7 +1163,7 @@ ErrHandler:
                                     .SharePointField = ""
                                 End With
 
-                                If blnNextField = False Then
+                                If blnUnwantedField = False Then
                                     ' The first property with a given name wins. AddBodyFields
                                     ' relies on the same rule, so a Body property found here keeps
                                     ' its own type.
