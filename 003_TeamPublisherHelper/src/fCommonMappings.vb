@@ -405,7 +405,7 @@ SubErrHandler:
             ' settings are saved, so a failure here does not lose the mapping.
             AddUpdateChoiceItems()
 
-            Call subSendMessage(0)
+            Call subSendMessage(enRefreshType.RefreshAddInState)
 
             Me.Close()
             On Error Resume Next

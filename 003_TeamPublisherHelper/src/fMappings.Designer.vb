@@ -35,7 +35,7 @@ Partial Class fMappings
         Me.menuMapping = New System.Windows.Forms.ToolStripSplitButton
         Me.cmdCopyFromCommon = New System.Windows.Forms.ToolStripMenuItem
         Me.cmdCopyFromFolder = New System.Windows.Forms.ToolStripMenuItem
-        Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripSeparator
+        Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator
         Me.cmdCopyListAndMappingFromCommon = New System.Windows.Forms.ToolStripMenuItem
         Me.cmdCopyListAndMappingFromFolder = New System.Windows.Forms.ToolStripMenuItem
         Me.Label4 = New System.Windows.Forms.Label
@@ -195,7 +195,7 @@ Partial Class fMappings
         'menuMapping
         '
         Me.menuMapping.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        Me.menuMapping.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cmdCopyFromCommon, Me.cmdCopyFromFolder, Me.ToolStripMenuItem1, Me.cmdCopyListAndMappingFromCommon, Me.cmdCopyListAndMappingFromFolder})
+        Me.menuMapping.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cmdCopyFromCommon, Me.cmdCopyFromFolder, Me.ToolStripSeparator1, Me.cmdCopyListAndMappingFromCommon, Me.cmdCopyListAndMappingFromFolder})
         Me.menuMapping.Image = CType(resources.GetObject("menuMapping.Image"), System.Drawing.Image)
         Me.menuMapping.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.menuMapping.Name = "menuMapping"
@@ -214,10 +214,10 @@ Partial Class fMappings
         Me.cmdCopyFromFolder.Size = New System.Drawing.Size(341, 22)
         Me.cmdCopyFromFolder.Text = "Mappings Only from Folder Pool"
         '
-        'ToolStripMenuItem1
+        'ToolStripSeparator1
         '
-        Me.ToolStripMenuItem1.Name = "ToolStripMenuItem1"
-        Me.ToolStripMenuItem1.Size = New System.Drawing.Size(338, 6)
+        Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
+        Me.ToolStripSeparator1.Size = New System.Drawing.Size(338, 6)
         '
         'cmdCopyListAndMappingFromCommon
         '
@@ -599,7 +599,7 @@ Partial Class fMappings
     Friend WithEvents menuMapping As System.Windows.Forms.ToolStripSplitButton
     Friend WithEvents cmdCopyFromCommon As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents cmdCopyFromFolder As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents cmdCopyListAndMappingFromCommon As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents cmdCopyListAndMappingFromFolder As System.Windows.Forms.ToolStripMenuItem
 End Class

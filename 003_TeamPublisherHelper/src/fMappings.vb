@@ -146,7 +146,7 @@ L0:
     ''' </summary>
     Private Sub ApplyMappings(Optional ByVal blnReload As Boolean = False, Optional ByVal blnCopyMappingsMessage As Boolean = False)
         Dim I As Long
-        Dim vTmp As Object
+        Dim vOutlookField As Object
 
         On Error GoTo L0
 
@@ -164,14 +164,14 @@ L0:
                     .Row = I
                 End With
 
-                vTmp = Nothing
-                Dim vTmp1 As Object = Nothing
+                vOutlookField = Nothing
+                Dim vDataType As Object = Nothing
 
-                Me.FPS.GetText(1, I, vTmp)
+                Me.FPS.GetText(1, I, vOutlookField)
 
                 ' Rows whose data type cell is empty get no drop-down.
-                If Me.FPS.GetText(2, I, vTmp1) Then
-                    Me.FPS.TypeComboBoxList = objListFields.ToDropDownList(vTmp1, vTmp)
+                If Me.FPS.GetText(2, I, vDataType) Then
+                    Me.FPS.TypeComboBoxList = objListFields.ToDropDownList(vDataType, vOutlookField)
                 End If
 
             Next I
@@ -198,19 +198,18 @@ L0:
         Dim I As Long
         Dim objMapping As cMapping
         Dim objField As cSharePointField
-        Dim vTmp As Object
-        Dim vTemp1 As Object
+        Dim vOutlookField As Object
 
         Dim intMappingCount As Integer = objMappings.dicList.Count
         Dim intAppliedMapping As Integer = 0
 
         For Each objMapping In objMappings.dicList.Values
             For I = 1 To (Me.FPS.DataRowCnt)
-                vTmp = Nothing
-                Me.FPS.GetText(1, I, vTmp)
+                vOutlookField = Nothing
+                Me.FPS.GetText(1, I, vOutlookField)
 
                 ' Outlook field names are matched without regard to case.
-                If LCase(vTmp) = LCase(objMapping.OutlookField) Then
+                If LCase(vOutlookField) = LCase(objMapping.OutlookField) Then
                     If objListFields.dicList.ContainsKey(objMapping.SharePointField) Then
                         intAppliedMapping += 1
 
@@ -219,9 +218,7 @@ L0:
                         ' The cell shows the field's Caption, but the stored mapping and
                         ' objListFields use the internal Name. A mapping counts only if that Name
                         ' still exists in the list.
-                        vTemp1 = objField.Caption
-
-                        Me.FPS.SetText(SHAREPOINT_FIELD_COLUMN, I, vTemp1)
+                        Me.FPS.SetText(SHAREPOINT_FIELD_COLUMN, I, objField.Caption)
                     End If
                 End If
             Next I
@@ -244,9 +241,6 @@ L0:
 
     Private Sub subSetupGrid()
         On Error GoTo L0
-        Dim strTemp As String
-
-        strTemp = "Outlook Field"
 
         'mapping FP spread
         With Me.FPS
@@ -256,7 +250,7 @@ L0:
             .MaxCols = 4
             ' Row 0 is the header row. Columns are 1 Outlook Field, 2 Data Type, 3 User Defined
             ' Field, 4 SharePoint Field.
-            .SetText(1, 0, strTemp)
+            .SetText(1, 0, "Outlook Field")
 
             .Col = 1
 
@@ -413,11 +407,10 @@ L0:
     Private Sub cmdSave_Click(ByVal sender As System.Object, _
                               ByVal e As System.EventArgs) Handles cmdSave.Click
         Dim I As Long
-        Dim vTmp As Object
-        Dim vTmp1 As Object
+        Dim vSharePointField As Object
+        Dim vOutlookField As Object
         Dim strMessage As String
         Dim objMapping As cMapping
-        Dim strSharePointField As String
 
         On Error GoTo L0
 
@@ -427,20 +420,19 @@ L0:
 
         For I = 1 To (Me.FPS.DataRowCnt)
 
-            vTmp = Nothing
-            Me.FPS.GetText(SHAREPOINT_FIELD_COLUMN, I, vTmp)
+            vSharePointField = Nothing
+            Me.FPS.GetText(SHAREPOINT_FIELD_COLUMN, I, vSharePointField)
 
-            If Trim(vTmp) <> "" Then
-                vTmp1 = Nothing
-                Me.FPS.GetText(1, I, vTmp1)
+            If Trim(vSharePointField) <> "" Then
+                vOutlookField = Nothing
+                Me.FPS.GetText(1, I, vOutlookField)
 
                 objMapping = New cMapping
                 With objMapping
-                    .OutlookField = Trim(vTmp1)
+                    .OutlookField = Trim(vOutlookField)
                     ' Column 4 shows the display caption, so it is turned back into the internal
                     ' field name before storing.
-                    strSharePointField = objListFields.GetSharePointFieldName(Trim(vTmp))
-                    .SharePointField = strSharePointField
+                    .SharePointField = objListFields.GetSharePointFieldName(Trim(vSharePointField))
                 End With
 
                 If objMappings.dicList.ContainsKey(objMapping.OutlookField) = False Then
@@ -485,7 +477,7 @@ L0:
                 'Adding choice items to Choice type SharePoint Fields
                 Call AddUpdateChoiceItems()
 
-                Call subSendMessage(0)
+                Call subSendMessage(enRefreshType.RefreshAddInState)
             End With
 
             Me.Close()
@@ -521,42 +513,42 @@ L0:
         'if yes, then update the SharePoint Choice field with the singular or multiple values accordingly
 
         Dim I As Long
-        Dim vTmp As Object
-        Dim vTmpOA As Object
-        Dim vTmpSP As Object
+        Dim vOutlookField As Object
+        Dim vDataType As Object
+        Dim vSharePointField As Object
         Dim strSharePointField As String
-        Dim oVarList As Object
+        Dim objChoiceList As Object
         On Error GoTo L0
 
         For I = 1 To (Me.FPS.DataRowCnt)
 
-            vTmpSP = Nothing
-            Me.FPS.GetText(SHAREPOINT_FIELD_COLUMN, I, vTmpSP)
+            vSharePointField = Nothing
+            Me.FPS.GetText(SHAREPOINT_FIELD_COLUMN, I, vSharePointField)
 
-            vTmpOA = Nothing
-            Me.FPS.GetText(2, I, vTmpOA)
+            vDataType = Nothing
+            Me.FPS.GetText(2, I, vDataType)
 
-            If Trim(vTmpSP) <> "" Then
-                vTmp = Nothing
-                Me.FPS.GetText(1, I, vTmp)
+            If Trim(vSharePointField) <> "" Then
+                vOutlookField = Nothing
+                Me.FPS.GetText(1, I, vOutlookField)
 
                 ' Column 2 must hold "Choice" or "Note" for these branches to run. Choice fields
                 ' push their choice list to the SharePoint field.
-                If CStr(vTmpOA) = "Choice" Then
-                    strSharePointField = objListFields.GetSharePointFieldName(Trim(vTmpSP))
+                If CStr(vDataType) = "Choice" Then
+                    strSharePointField = objListFields.GetSharePointFieldName(Trim(vSharePointField))
 
-                    oVarList = GetChoiceList(vTmp)
+                    objChoiceList = GetChoiceList(vOutlookField)
 
-                    Call populateFieldsToChoiceFieldSP(strSharePointField, vTmpSP, oVarList)
+                    Call populateFieldsToChoiceFieldSP(strSharePointField, vSharePointField, objChoiceList)
 
                 Else
                     'Only for 'HTML' Data Type in Outlook field, the Choice field in SharePoint will be configured
                     'to update with new rich text field type
-                    If CStr(vTmpOA) = "Note" And CStr(vTmp) = "HTMLBody" Then
+                    If CStr(vDataType) = "Note" And CStr(vOutlookField) = "HTMLBody" Then
                         If objTeamSettings.intRetainImagesInSharePoint Then
-                            strSharePointField = objListFields.GetSharePointFieldName(Trim(vTmpSP))
+                            strSharePointField = objListFields.GetSharePointFieldName(Trim(vSharePointField))
 
-                            Call UpdateSharePointCaseFieldSchemaSP(strSharePointField, vTmpSP, vTmpOA)
+                            Call UpdateSharePointCaseFieldSchemaSP(strSharePointField, vSharePointField, vDataType)
                         End If
                     End If
                 End If
@@ -648,20 +640,20 @@ L0:
         Dim objMapping1 As cMapping
         Dim objMapping As cMapping
         Dim strMsg As String = ""
-        Dim blnTest As Boolean
+        Dim blnIsNoteType As Boolean
 
         'identify if the user has already mapped an Outlook field to the selected SharePoint field
         'check if the SharePoint field is a Choice or Note field
-        blnTest = False
+        blnIsNoteType = False
 
         ' A SharePoint field may receive several Outlook fields only when GetDataType returns True
         ' for it. For any other field, two different Outlook fields mapped to it (e.g. Subject and
         ' Body both to Title) produce the message naming the first such pair. The result is ""
         ' when there is none.
         For Each objMapping In objMappings.dicList.Values
-            blnTest = objListFields.GetDataType(objMapping.SharePointField)
+            blnIsNoteType = objListFields.GetDataType(objMapping.SharePointField)
             For Each objMapping1 In objMappings.dicList.Values
-                If blnTest = False And objMapping.SharePointField = objMapping1.SharePointField And objMapping1.OutlookField <> objMapping.OutlookField Then
+                If blnIsNoteType = False And objMapping.SharePointField = objMapping1.SharePointField And objMapping1.OutlookField <> objMapping.OutlookField Then
                     strMsg = "'" & objMapping.OutlookField & "' and '" & objMapping1.OutlookField & "' cannot be mapped to the same SharePoint field." & vbNewLine & "You can map multiple Outlook fields to a single SharePoint field having a note data type (eg. description field) only!"
                     GoTo L0
                 End If
@@ -675,8 +667,8 @@ L1:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmMapping.DuplicateFields")
     End Function
 
-    Private Sub fSharePointMapping_Load(ByVal sender As System.Object, _
-                                        ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub fMappings_Load(ByVal sender As System.Object, _
+                               ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
 
@@ -687,44 +679,44 @@ L1:
 
         Dim strDataType As String
         Dim strNewListFieldName As String
-        Dim vTmp As Object
-        Dim vTmp1 As Object
+        Dim vSharePointField As Object
+        Dim vDataType As Object
         Dim strEquivalentListFieldType As String
 
-        vTmp = Nothing
-        Me.FPS.GetText(e.col, e.row, vTmp)
+        vSharePointField = Nothing
+        Me.FPS.GetText(e.col, e.row, vSharePointField)
 
-        vTmp1 = Nothing
-        Me.FPS.GetText(2, e.row, vTmp1)
+        vDataType = Nothing
+        Me.FPS.GetText(2, e.row, vDataType)
 
         'get the equivalent list field type based on the type of the newly selected outlook item's property
-        strEquivalentListFieldType = GetEquivalentSharePointDataType(vTmp1)
+        strEquivalentListFieldType = GetEquivalentSharePointDataType(vDataType)
 
         ' "[NEW LIST FIELD]" is a special entry in the combo. Choosing it asks for a name and adds
         ' a column to the list instead of mapping to an existing one.
-        If CStr(vTmp) = CONST_NEW_FIELD Then
+        If CStr(vSharePointField) = CONST_NEW_FIELD Then
             ' TopMost is dropped so the InputBox can appear above this form.
             Me.TopMost = False
 
             strNewListFieldName = InputBox("Specify a unique name for the new field!", "Field Name")
 
             ' An empty name clears the cell.
-            vTmp = ""
+            vSharePointField = ""
 
             Me.TopMost = True
 
             If strNewListFieldName <> "" Then
-                vTmp = strNewListFieldName
+                vSharePointField = strNewListFieldName
 
                 If AddNewFieldToSharePointList(strNewListFieldName, strEquivalentListFieldType) Then
                     ' blnReload True rebuilds the drop-downs without reapplying the saved
                     ' mappings, so selections made in other rows are kept.
                     Call LoadSPList(tCaseListSiteURL, tCaseListName, tCaseListGUID, True)
 
-                    Me.FPS.SetText(e.col, e.row, vTmp)
+                    Me.FPS.SetText(e.col, e.row, vSharePointField)
                 End If
             Else
-                Me.FPS.SetText(e.col, e.row, vTmp)
+                Me.FPS.SetText(e.col, e.row, vSharePointField)
             End If
 
         End If
@@ -905,8 +897,8 @@ L0:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "fSharePointMapping.cmdSharePointListURL_Click")
     End Sub
 
-    Private Sub fSharePointMapping_ResizeEnd(ByVal sender As Object, _
-                                             ByVal e As System.EventArgs) Handles Me.ResizeEnd
+    Private Sub fMappings_ResizeEnd(ByVal sender As Object, _
+                                    ByVal e As System.EventArgs) Handles Me.ResizeEnd
         On Error Resume Next
 
         ' Width never drops below 800. The 500-pixel minimum height applies only once a list is
@@ -1089,7 +1081,7 @@ L0:
     ''' comes back only after the form closes.
     ''' </summary>
     Public Function SelectSiteList() As Boolean
-        Dim blnTest As Boolean
+        Dim blnListChosen As Boolean
         On Error GoTo L0
 
         Dim strPreviousSharePointListURL As String
@@ -1121,7 +1113,7 @@ L0:
             strGUID = fChooseList.SelectedListGUID
 
             If strSiteURL <> "" And strName <> "" Then
-                blnTest = True
+                blnListChosen = True
                 tCaseListSiteURL = strSiteURL
                 tCaseListName = strName
                 tCaseListGUID = strGUID
@@ -1162,7 +1154,7 @@ L0:
                     Err.Clear()
                 End If
             Else
-                blnTest = False
+                blnListChosen = False
             End If
             fChooseList.Close()
         End If
@@ -1170,11 +1162,11 @@ L0:
         fChooseList = Nothing
         Err.Clear()
 
-        If Me.Visible = False And blnTest = True Then
+        If Me.Visible = False And blnListChosen = True Then
             Me.ShowDialog()
         End If
 
-        Return blnTest
+        Return blnListChosen
 
         Exit Function
 L0:
@@ -1189,19 +1181,19 @@ L0:
 
         Dim blnHTMLBody As Boolean
         Dim objItem As Object
-        Dim intRecordCount As Integer
+        Dim intIndex As Integer
         Dim objItemProperties As outlook.ItemProperties
         Dim objItemProperty As outlook.ItemProperty
         Dim objOutlookField As cOutlookField
         Dim objOutlookFields As cOutlookFields
-        Dim blnCustom As Boolean
+        Dim blnExistingItem As Boolean
 
         On Error GoTo L0
 
         objItem = Nothing
         blnHTMLBody = False
 
-        intRecordCount = 0
+        intIndex = 0
 
         On Error GoTo L0
 
@@ -1219,7 +1211,7 @@ L0:
                         ' folder's default type is created instead.
                         If objFolder.items.Count > 0 And ConfigureListSetting.strFormType = "0" Then
                             objItem = objFolder.items(1)
-                            blnCustom = True
+                            blnExistingItem = True
                         Else
                             objItem = oua.CreateItem(outlook.OlItemType.olMailItem)
                         End If
@@ -1227,7 +1219,7 @@ L0:
                     Case outlook.OlItemType.olAppointmentItem
                         If objFolder.items.Count > 0 And ConfigureListSetting.strFormType = "0" Then
                             objItem = objFolder.items(1)
-                            blnCustom = True
+                            blnExistingItem = True
                         Else
                             objItem = oua.CreateItem(outlook.OlItemType.olAppointmentItem)
                         End If
@@ -1235,7 +1227,7 @@ L0:
                     Case outlook.OlItemType.olContactItem
                         If objFolder.items.Count > 0 And ConfigureListSetting.strFormType = "0" Then
                             objItem = objFolder.items(1)
-                            blnCustom = True
+                            blnExistingItem = True
                         Else
                             objItem = oua.CreateItem(outlook.OlItemType.olContactItem)
                         End If
@@ -1243,7 +1235,7 @@ L0:
                     Case outlook.OlItemType.olTaskItem
                         If objFolder.items.Count > 0 And ConfigureListSetting.strFormType = "0" Then
                             objItem = objFolder.items(1)
-                            blnCustom = True
+                            blnExistingItem = True
                         Else
                             objItem = oua.CreateItem(outlook.OlItemType.olTaskItem)
                         End If
@@ -1251,7 +1243,7 @@ L0:
                     Case outlook.OlItemType.olJournalItem
                         If objFolder.items.Count > 0 And ConfigureListSetting.strFormType = "0" Then
                             objItem = objFolder.items(1)
-                            blnCustom = True
+                            blnExistingItem = True
                         Else
                             objItem = oua.CreateItem(outlook.OlItemType.olJournalItem)
                         End If
@@ -1259,7 +1251,7 @@ L0:
                 End Select
             ElseIf strCustomMessageClass = "IPM.Post" Then
                 If objFolder.items.Count > 0 And ConfigureListSetting.strFormType = "0" Then
-                    blnCustom = True
+                    blnExistingItem = True
                     objItem = objFolder.items(1)
                 Else
                     objItem = oua.CreateItem(outlook.OlItemType.olPostItem)
@@ -1283,11 +1275,11 @@ L0:
                     If objItemProperties.Count > 0 Then
                         objOutlookFields = New cOutlookFields
 
-                        Dim UnwantedFields As Boolean
+                        Dim blnUnwantedField As Boolean
 
-                        For intRecordCount = 0 To objItemProperties.Count - 1
-                            UnwantedFields = False
-                            objItemProperty = objItemProperties.Item(intRecordCount)
+                        For intIndex = 0 To objItemProperties.Count - 1
+                            blnUnwantedField = False
+                            objItemProperty = objItemProperties.Item(intIndex)
 
                             If Not objItemProperty Is Nothing Then
                                 If IsUnwantedFields(objItemProperty) = False Then
@@ -1303,7 +1295,7 @@ L0:
                                                 'its actually a field with date values
                                                 .FieldType = cOutlookField.TypeConstants.DateInternal
                                             Else
-                                                UnwantedFields = True
+                                                blnUnwantedField = True
 
                                                 .FieldType = objItemProperty.Type
                                             End If
@@ -1322,7 +1314,7 @@ L0:
                                         .SharePointField = ""
                                     End With
 
-                                    If UnwantedFields = False Then
+                                    If blnUnwantedField = False Then
                                         If objOutlookFields.dicList.ContainsKey(objOutlookField.FieldName) = False Then
                                             objOutlookFields.dicList.Add(objOutlookField.FieldName, objOutlookField)
                                         End If
@@ -1365,10 +1357,10 @@ L0:
                 objOutlookFields = Nothing
                 objItemProperties = Nothing
 
-                ' Only an item taken from the folder itself has blnCustom set. Items created with
+                ' Only an item taken from the folder itself has blnExistingItem set. Items created with
                 ' CreateItem or Items.Add exist only to read their properties, so they are deleted
                 ' here.
-                If blnCustom = False Then
+                If blnExistingItem = False Then
                     objItem.Delete()
                 End If
 
@@ -1388,15 +1380,15 @@ L0:
         'change the backcolor of the row of User Defined fields to Red so as to identify them in the grid
         On Error GoTo L0
 
-        Dim intRow As Long
+        Dim lngRow As Long
         Dim vUserDefinedField As Object
 
-        For intRow = 1 To FPS.DataRowCnt
+        For lngRow = 1 To FPS.DataRowCnt
             vUserDefinedField = Nothing
 
-            If FPS.GetText(3, intRow, vUserDefinedField) Then
+            If FPS.GetText(3, lngRow, vUserDefinedField) Then
                 If CStr(vUserDefinedField) <> "" Then
-                    FPS.Row = intRow
+                    FPS.Row = lngRow
                     FPS.Col = 1
                     FPS.Col2 = 3
 
