@@ -16,20 +16,20 @@ Public Class fChooseCommonLists
         ' Setting SelectedIndex raises SelectedIndexChanged, which fills lvLists, so the count
         ' check below sees that type's lists. If the folder type matches none, nothing is selected
         ' and the list stays empty.
-        Dim olFolderType As enDefaultFolderMode = GetOutlookFolderType()
-        If olFolderType = enDefaultFolderMode.MailFolder Then
+        Dim intFolderMode As enDefaultFolderMode = GetOutlookFolderType()
+        If intFolderMode = enDefaultFolderMode.MailFolder Then
             cbTypes.SelectedIndex = 0
 
-        ElseIf olFolderType = enDefaultFolderMode.AppointmentFolder Then
+        ElseIf intFolderMode = enDefaultFolderMode.AppointmentFolder Then
             cbTypes.SelectedIndex = 1
 
-        ElseIf olFolderType = enDefaultFolderMode.TaskFolder Then
+        ElseIf intFolderMode = enDefaultFolderMode.TaskFolder Then
             cbTypes.SelectedIndex = 2
 
-        ElseIf olFolderType = enDefaultFolderMode.JournalFolder Then
+        ElseIf intFolderMode = enDefaultFolderMode.JournalFolder Then
             cbTypes.SelectedIndex = 3
 
-        ElseIf olFolderType = enDefaultFolderMode.ContactFolder Then
+        ElseIf intFolderMode = enDefaultFolderMode.ContactFolder Then
             cbTypes.SelectedIndex = 4
         End If
 
@@ -133,7 +133,7 @@ L0:
     ''' </summary>
     Private Function DeleteCommonMapping(ByVal strKey As String) As Boolean
         On Error GoTo L0
-        Dim retVal As Boolean = False
+        Dim blnRemoved As Boolean = False
 
         Select Case cbTypes.SelectedIndex
             Case 0
@@ -142,35 +142,35 @@ L0:
                     ' The whole remaining collection is saved, under strTPS1 to strTPS5 matching
                     ' type index 0 to 4.
                     objTeamSettings.SaveConfiguredList("strTPS1", objTeamSettings.objConfiguredListsMail.ToStringValues())
-                    retVal = True
+                    blnRemoved = True
                 End If
             Case 1
                 If objTeamSettings.objConfiguredListsAppointment.DicList.ContainsKey(strKey) Then
                     objTeamSettings.objConfiguredListsAppointment.DicList.Remove(strKey)
                     objTeamSettings.SaveConfiguredList("strTPS2", objTeamSettings.objConfiguredListsAppointment.ToStringValues())
-                    retVal = True
+                    blnRemoved = True
                 End If
             Case 2
                 If objTeamSettings.objConfiguredListsTask.DicList.ContainsKey(strKey) Then
                     objTeamSettings.objConfiguredListsTask.DicList.Remove(strKey)
                     objTeamSettings.SaveConfiguredList("strTPS3", objTeamSettings.objConfiguredListsTask.ToStringValues())
-                    retVal = True
+                    blnRemoved = True
                 End If
             Case 3
                 If objTeamSettings.objConfiguredListsJournal.DicList.ContainsKey(strKey) Then
                     objTeamSettings.objConfiguredListsJournal.DicList.Remove(strKey)
                     objTeamSettings.SaveConfiguredList("strTPS4", objTeamSettings.objConfiguredListsJournal.ToStringValues())
-                    retVal = True
+                    blnRemoved = True
                 End If
             Case 4
                 If objTeamSettings.objConfiguredListsContact.DicList.ContainsKey(strKey) Then
                     objTeamSettings.objConfiguredListsContact.DicList.Remove(strKey)
                     objTeamSettings.SaveConfiguredList("strTPS5", objTeamSettings.objConfiguredListsContact.ToStringValues())
-                    retVal = True
+                    blnRemoved = True
                 End If
         End Select
 
-        DeleteCommonMapping = retVal
+        DeleteCommonMapping = blnRemoved
         Exit Function
 L0:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "fChooseCommonLists.DeleteCommonMapping")

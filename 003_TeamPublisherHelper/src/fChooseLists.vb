@@ -1,6 +1,5 @@
 Public Class fChooseLists
 
-    Dim strLists As String
     ''' <summary>
     ''' Set this before the form loads, because the captions read it only at load.
     ''' </summary>
@@ -109,10 +108,10 @@ L0:
 3:      If Not lvLists.SelectedItems Is Nothing Then
 4:          If lvLists.SelectedItems.Count > 0 Then
 
-5:              Dim struid As String = lvLists.SelectedItems(0).Tag
-6:              Dim msgres As MsgBoxResult = MsgBox("Are you sure you want to remove the Mapping settings done for this folder with the SharePoint list '" & lvLists.SelectedItems(0).SubItems(0).Text & "'?", CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo, MsgBoxStyle))
-7:              If msgres = MsgBoxResult.Yes Then
-8:                  If objTeamSettings.RemoveFolderConfiguredListFromSharePoint(struid) = True Then
+5:              Dim strKey As String = lvLists.SelectedItems(0).Tag
+6:              Dim intReply As MsgBoxResult = MsgBox("Are you sure you want to remove the Mapping settings done for this folder with the SharePoint list '" & lvLists.SelectedItems(0).SubItems(0).Text & "'?", CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo, MsgBoxStyle))
+7:              If intReply = MsgBoxResult.Yes Then
+8:                  If objTeamSettings.RemoveFolderConfiguredListFromSharePoint(strKey) = True Then
 9:                      On Error Resume Next
 10:                     lvLists.SelectedItems(0).Remove()
 11:                     Err.Clear()
