@@ -45,7 +45,7 @@ L0:
     ''' <summary>
     ''' True when the field is a Note field, the only kind several Outlook fields may be mapped to.
     ''' </summary>
-    Public Function GetDataType(ByVal strName As String) As Boolean
-        GetDataType = dicList.ContainsKey(strName) AndAlso dicList(strName).FieldType = "Note"
+    Public Function IsNoteField(ByVal strName As String) As Boolean
+        IsNoteField = dicList.ContainsKey(strName) AndAlso dicList(strName).FieldType = "Note"
     End Function
 End Class

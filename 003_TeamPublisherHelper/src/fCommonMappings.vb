@@ -628,7 +628,7 @@ SubErrHandler:
 
             ' A True result exempts this SharePoint field from the clash check, because several
             ' Outlook fields may share a Note field.
-            blnIsNoteType = objListFields.GetDataType(objMapping.SharePointField)
+            blnIsNoteType = objListFields.IsNoteField(objMapping.SharePointField)
 
             For Each objMapping1 In objMappings.dicList.Values
                 ' Every pair is compared, so n mappings cost n² checks. Only the first clash found

@@ -646,12 +646,12 @@ L0:
         'check if the SharePoint field is a Choice or Note field
         blnIsNoteType = False
 
-        ' A SharePoint field may receive several Outlook fields only when GetDataType returns True
+        ' A SharePoint field may receive several Outlook fields only when IsNoteField returns True
         ' for it. For any other field, two different Outlook fields mapped to it (e.g. Subject and
         ' Body both to Title) produce the message naming the first such pair. The result is ""
         ' when there is none.
         For Each objMapping In objMappings.dicList.Values
-            blnIsNoteType = objListFields.GetDataType(objMapping.SharePointField)
+            blnIsNoteType = objListFields.IsNoteField(objMapping.SharePointField)
             For Each objMapping1 In objMappings.dicList.Values
                 If blnIsNoteType = False And objMapping.SharePointField = objMapping1.SharePointField And objMapping1.OutlookField <> objMapping.OutlookField Then
                     strMsg = "'" & objMapping.OutlookField & "' and '" & objMapping1.OutlookField & "' cannot be mapped to the same SharePoint field." & vbNewLine & "You can map multiple Outlook fields to a single SharePoint field having a note data type (eg. description field) only!"

@@ -132,7 +132,7 @@ Public Class SharePointFieldsTests
         Dim objFields As cSharePointFields = GetType(fMappings).GetField("objListFields", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fMapping)
         Assert.Equal({"Title", "Attachments", "Notes"}, objFields.dicList.Keys)
         Assert.Equal("Notes", objFields.GetSharePointFieldName("Case Notes"))
-        Assert.True(objFields.GetDataType("Notes"))
+        Assert.True(objFields.IsNoteField("Notes"))
         fMapping.Dispose()
     End Sub
 End Class
